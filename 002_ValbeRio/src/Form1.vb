@@ -1,0 +1,6 @@
+''' <summary>
+''' This class is empty; the designer part only sets size and title.
+''' </summary>
+Public Class Form1
+
+End Class
