@@ -2,7 +2,7 @@ Imports DevExpress
 Imports DevExpress.XtraEditors
 Imports GuardataFenreVik.PAC
 Imports System.Runtime.CompilerServices
-Imports NASA.CONSOFT.Data.Logic
+Imports LORVAVEX.MINETRA.Data.Logic
 Public Class CfdiInvoiceReportForm
 
     ''' <summary>
@@ -16,7 +16,7 @@ Public Class CfdiInvoiceReportForm
     End Sub
 
     Private Sub BarButtonItem1_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BarButtonItem1.ItemClick
-        NASA.CONSOFT.WinForms.Common.Classes.CLS_Excel.ExportAndOpenExcelFile(Me.GridControl1)
+        LORVAVEX.MINETRA.WinForms.Common.Classes.CLS_Excel.ExportAndOpenExcelFile(Me.GridControl1)
     End Sub
 
 End Class

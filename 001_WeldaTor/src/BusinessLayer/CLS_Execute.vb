@@ -23,7 +23,7 @@ Public Class CLS_Execute
     ''' </summary>
     Public Function Login(ByVal Parameters As String(), ByVal Path As String) As String
         Try
-            If [GLOBAL].CONFIG IsNot Nothing OrElse String.IsNullOrEmpty([GLOBAL].CONFIG.SystemConnectionString) Then
+            If [GLOBAL].CONFIG Is Nothing OrElse String.IsNullOrEmpty([GLOBAL].CONFIG.SystemConnectionString) Then
                 [GLOBAL].CONFIG = New LORVAVEX.PROCNASA.BusinessLayer.CLS_Config99("Lorvavex", Path)
                 [GLOBAL].CONFIG.Read()
                 [GLOBAL].CONFIG.CONN_STRING_SIST = [GLOBAL].CONFIG.EstuderConnectionString

@@ -6,12 +6,12 @@ Imports System.Data.SqlClient
 Imports System.Data
 Imports System.Windows.Forms
 Imports WeldaTor.BusinessLayer
-Imports NASA.PROCNASA.DataAccess
-Imports NASA.CONSOFT.CoreFoundation
-Imports NASA.CONSOFT.CoreFoundation.Common.DataLayer
+Imports LORVAVEX.PROCNASA.DataAccess
+Imports LORVAVEX.MINETRA.CoreFoundation
+Imports LORVAVEX.MINETRA.CoreFoundation.Common.DataLayer
 
 Namespace DataLayer
-    Public Class CLS_gConf_Import_SPDAL
+    Partial Public Class CLS_gConf_Import_SPDAL
 
         Public Const BookName As String = "Conf_Import_SP"
         Public HeaderTableName As String = ""
@@ -32,8 +32,8 @@ Namespace DataLayer
         ''' then has no table name.
         ''' </summary>
         Public Sub New()
-            If Not NASA.PROCNASA.[GLOBAL].CONFIG Is Nothing AndAlso Not String.IsNullOrEmpty(NASA.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString) Then
-                ConnectionString = NASA.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString
+            If Not LORVAVEX.PROCNASA.[GLOBAL].CONFIG Is Nothing AndAlso Not String.IsNullOrEmpty(LORVAVEX.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString) Then
+                ConnectionString = LORVAVEX.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString
                 Dim BMA As New eBook.DataLayer.CLS_MAESTRA
                 HeaderTableName = BMA.GetHeaderTableName(BookName)
             End If
@@ -666,48 +666,6 @@ Namespace DataLayer
             End Try
         End Function
 
-        ''' <summary>
-        ''' This first sets EstatusSAT = 1 on every store row whose UUID appears in
-        ''' TablaActiva.FACT_UUID, stamping GETDATE() and the user 'NASA'. It then reports one row
-        ''' per FACT_UUID and matching store row, so a UUID stored twice gives two rows. The RIGHT
-        ''' JOIN keeps UUIDs that have no store row, with NULL store columns and the message "No se
-        ''' encontró en Guardata".
-        ''' </summary>
-        Public Function SetEstatusgMaestra(ByVal TablaActiva As String, ByVal ConnString As String) As DataTable
-            Try
-                Dim BMA As New eBook.DataLayer.CLS_MAESTRA With {.ConnectionString = ConnString}
-                Dim MaestraName As String = BMA.GetHeaderTableName("gMaestra")
-                Dim strQuery As New StringBuilder
-                strQuery.AppendLine("Update GM")
-                strQuery.AppendLine("SET GM.EstatusSAT = 1,")
-                strQuery.AppendLine("GM.FechaCambioEstatus = GETDATE(),")
-                strQuery.AppendLine("GM.ULTIMOUSR = 'NASA',")
-                strQuery.AppendLine("GM.FHA_CAMBIO = GETDATE()")
-                strQuery.AppendLine(String.Format("From {0} GM", MaestraName))
-                strQuery.AppendLine("INNER JOIN")
-                strQuery.AppendLine(String.Format("{0} TMP", QuoteIdentifier(TablaActiva)))
-                strQuery.AppendLine("On GM.UUID = TMP.FACT_UUID;")
-
-                strQuery.AppendLine("Select TMP.FACT_UUID as UUID, GM.RFCEmisor, GM.RazonSocialEmisor, GM.RFCReceptor, GM.RazonSocialReceptor, GM.FechaFacturacion, GM.FechaTimbrado, GM.Total, GM.TipoComprobante, CASE WHEN GM.UUID IS NULL THEN 'No se encontró en Guardata' ELSE 'Registro actualizado' END As Mensaje ")
-                strQuery.AppendLine(String.Format("From {0} GM", MaestraName))
-                strQuery.AppendLine("RIGHT JOIN")
-                strQuery.AppendLine(String.Format("{0} TMP", QuoteIdentifier(TablaActiva)))
-                strQuery.AppendLine("On GM.UUID = TMP.FACT_UUID;")
-
-                Dim dtEntity As DataTable = SqlHelper.ExecuteDatatable(strQuery.ToString(), ConnString)
-                If Not dtEntity Is Nothing Then
-                    If dtEntity.Rows.Count > 0 Then
-                        Return dtEntity
-                    End If
-                Else
-                    Return Nothing
-                End If
-            Catch ex As Exception
-                Dim sMessage As String = String.Format("CLS_Conf_Import_SPDAL.SetEstatusgMaestra: {0}", ex.Message)
-                Console.WriteLine(sMessage)
-                Throw New Exception(sMessage)
-            End Try
-        End Function
 
 #End Region
 

@@ -1,0 +1,15 @@
+''' <summary>
+''' Start: ValbeRio.exe &lt;login&gt; &lt;password&gt; &lt;OPTION&gt; [parameters].
+''' </summary>
+Module Program
+    Sub Main(ByVal args As String())
+        Dim Execute As New WeldaTor.BusinessLayer.CLS_Execute
+        Dim Message As String = Execute.Login(args, Application.StartupPath)
+        If Not String.IsNullOrEmpty(Message) Then
+            MessageBox.Show(Message)
+            Return
+        End If
+        Dim MenuOption As New Classes.CLS_MenuOption(Execute.OptionKey) With {.ParameterList = Execute.ParameterList}
+        MenuOption.PerformOption()
+    End Sub
+End Module
