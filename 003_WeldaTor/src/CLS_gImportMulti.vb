@@ -275,6 +275,7 @@ Public Class CLS_gImportMulti
                 ' so it also counts as passed here.
                 If (FinishImportProveedores = True Or String.IsNullOrEmpty(ErrorP)) And (FinishImportAcreedores = True Or String.IsNullOrEmpty(ErrorA)) And (FinishImportClientes = True Or String.IsNullOrEmpty(ErrorC)) Then
                     strMessaje = "Importacion Finalizada correctamente"
+                    HasError = False
                 Else
                     strMessaje = "Problemas de Importacion" + Chr(13) + Chr(10)
                     If FinishImportProveedores = False Then
@@ -286,11 +287,10 @@ Public Class CLS_gImportMulti
                     If FinishImportClientes = False Then
                         strMessaje = strMessaje + "Clientes: " + ErrorC
                     End If
-
+                    AddError(strMessaje)
                 End If
-                ' HasError is set back to False once the loop completes, even though entries in
-                ' ErrorList stay. Start depends on this flag to choose between "true" and "false".
-                HasError = False
+                ' HasError is set back to False only when every origin passed. A failed origin's
+                ' message goes to ErrorList through AddError, so Start answers "false" with it.
             Catch ex As Exception
                 ' On failure, the drops queued so far run on the connString that was current when
                 ' the failure happened. The error message is then recorded.
@@ -558,7 +558,7 @@ Public Class CLS_gImportMulti
         End If
     End Sub
 
-    Private Function VerifyGetSelectProject(ByVal idProject As String) As CHK_NET.EntityObjects.CLS_ProjectInfo
+    Public Function VerifyGetSelectProject(ByVal idProject As String) As CHK_NET.EntityObjects.CLS_ProjectInfo
         ' An empty or non-positive id returns Nothing without touching CONFIG. A non-numeric id
         ' throws from Convert.ToInt32.
         If Not String.IsNullOrEmpty(idProject) AndAlso Convert.ToInt32(idProject) > 0 Then

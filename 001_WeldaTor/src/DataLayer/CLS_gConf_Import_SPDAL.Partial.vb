@@ -30,6 +30,8 @@ Namespace DataLayer
         ''' Without a global config that holds a non-empty system connection string,
         ''' ConnectionString and HeaderTableName stay empty. Every query built on HeaderTableName
         ''' then has no table name.
+        ''' HeaderTableName is resolved only when a global configuration with a system connection string
+        ''' exists. Otherwise it stays "" and the queries here have no table name.
         ''' </summary>
         Public Sub New()
             If Not LORVAVEX.PROCNASA.[GLOBAL].CONFIG Is Nothing AndAlso Not String.IsNullOrEmpty(LORVAVEX.PROCNASA.[GLOBAL].CONFIG.SystemConnectionString) Then
@@ -47,6 +49,8 @@ Namespace DataLayer
         Public Function GetEntityObject() As DataTable
             Try
                 Dim strQuery As String = String.Empty
+                ' Only rows with NUM_DOC > 0 are returned, which leaves out rows removed by Delete.
+                ' Returns Nothing when no row matches.
                 strQuery = String.Format("SELECT * FROM {0} WHERE NUM_DOC > 0", HeaderTableName)
 
                 Dim dtEntity As DataTable = SqlHelper.ExecuteDatatable(strQuery, ConnectionString)
@@ -60,6 +64,7 @@ Namespace DataLayer
                 End If
 
             Catch ex As Exception
+                ' Errors are rethrown as a new Exception whose message starts with the method name.
                 Dim sMessage As String = String.Format("CLS_Conf_Import_SPDAL.GetEntityObject: {0}", ex.Message)
                 Console.WriteLine(sMessage)
                 Throw New Exception(sMessage)
@@ -70,6 +75,8 @@ Namespace DataLayer
         ''' A null column leaves the entity's default value in place. Column NombreProyecto maps to
         ''' NomProyecto, and TipoAccion maps to TipoAcccion. Insert and Update write the same pairs
         ''' back, so a new column has to be added in all three places.
+        ''' Row must contain every column read below; a missing column makes Row.Item throw. DBNull
+        ''' values leave the entity's default in place.
         ''' </summary>
         Public Function GetEntityObject(ByVal Row As DataRow) As CLS_Conf_Import_SPInfo
             Try
@@ -80,6 +87,7 @@ Namespace DataLayer
                 Dim Entity As New CLS_Conf_Import_SPInfo
 
                 If Not Row Is Nothing Then
+                    'Inicio de aganacion Sp'
                     With Entity
                         If Not IsDBNull(Row("Num_Doc")) Then .Id = CInt(Row("Num_Doc"))
                         If Not IsDBNull(Row("Servidor")) Then .Servidor = CStr(Row("Servidor"))
@@ -121,6 +129,8 @@ Namespace DataLayer
         ''' <summary>
         ''' This returns an empty entity, not Nothing, when the Id matches no live row. An Id of 0
         ''' or below never matches, because of NUM_DOC &gt; 0.
+        ''' Returns an empty entity, not Nothing, when no row matches. An Id of zero or below can never
+        ''' match because of NUM_DOC &gt; 0.
         ''' </summary>
         Public Function GetEntityObject(ByVal Id As Integer) As CLS_Conf_Import_SPInfo
             Try
@@ -145,6 +155,9 @@ Namespace DataLayer
         ''' <summary>
         ''' NULL in MultiEmpresa or TipoAccion counts as 0, so rows with no TipoAccion fall in this
         ''' list. GetEntityObjectListCancelados uses TipoAccion 1.
+        ''' TipoAccion 0 (or NULL) selects import configurations, and TipoAccion 1 selects cancellation
+        ''' ones. A NULL MultiEmpresa counts as 0. Returns Nothing, not an empty table, when nothing
+        ''' matches.
         ''' </summary>
         Public Function GetEntityObjectList(ByVal MultiEmpresa As Integer) As DataTable
             Try
@@ -171,6 +184,8 @@ Namespace DataLayer
         ''' <summary>
         ''' This uses the same filter as GetEntityObjectList and maps the rows to entities. Nothing
         ''' comes back both for a null table and for zero rows.
+        ''' Same filter as GetEntityObjectList, mapped to entities. Returns Nothing rather than an empty
+        ''' list when nothing matches.
         ''' </summary>
         Public Function GetEntityObject_List(ByVal Multiempresa As Integer) As List(Of CLS_Conf_Import_SPInfo)
             Try
@@ -212,6 +227,9 @@ Namespace DataLayer
 
         ''' <summary>
         ''' inserta un nuevo gConf_Import_SPInfo
+        ''' The field list must stay in step with Update and with GetEntityObject(Row) when a column is
+        ''' added. MultiEmpresa is stored as 1 or 0. Id is not sent; the return value comes from
+        ''' InsertinBook.
         ''' </summary>
         ''' <param name="Conf_Import_SPInfo">objeto a insertar</param>
         ''' <returns>identificador del objeto nuevo en BD</returns>
@@ -227,6 +245,7 @@ Namespace DataLayer
 
                         With Conf_Import_SPInfo
 
+                            'Inicio de Adaptacion SP'
                             strField_Values.Add(New CLS_FieldValues("Servidor", .Servidor))
                             strField_Values.Add(New CLS_FieldValues("USR", .USR))
                             strField_Values.Add(New CLS_FieldValues("Password", .Password))
@@ -282,6 +301,7 @@ Namespace DataLayer
 
                         With Conf_Import_SPInfo
 
+                            'Inicio de adaptacion SP'
                             strField_Values.Add(New CLS_FieldValues("Servidor", .Servidor))
                             strField_Values.Add(New CLS_FieldValues("USR", .USR))
                             strField_Values.Add(New CLS_FieldValues("Password", .Password))
@@ -310,6 +330,7 @@ Namespace DataLayer
 
                         ' The row to change is picked by .Id. An entity built from a missing row
                         ' keeps its default Id.
+                        ' The row to change is chosen by Conf_Import_SPInfo.Id.
                         lngRows = eBook.DataLayer.Functions.UpdateinBook(BookName, strField_Values, Nothing, .Id, ConnectionString)
 
                     End With
@@ -342,6 +363,7 @@ Namespace DataLayer
 
         ''' <summary>
         ''' This is the same as GetEntityObjectList, but for TipoAccion 1.
+        ''' Cancellation configurations are the rows with TipoAccion = 1.
         ''' </summary>
         Public Function GetEntityObjectListCancelados(ByVal MultiEmpresa As Integer) As DataTable
             Try
@@ -369,10 +391,17 @@ Namespace DataLayer
 
 #Region "Dashboard Get Data"
 
+        ''' <summary>
+        ''' Builds one T-SQL batch that returns a row per day from FhaInicial to FhaFinal inclusive.
+        ''' Each row holds the archive invoice count for Origen, joined to the ERP totals in TablaActiva
+        ''' (columns FECHAERP and CANTIDADERP).
+        ''' </summary>
         Public Function GetgmCant(ByVal FhaInicial As String, ByVal FhaFinal As String, ByVal TablaActiva As String, ByVal Origen As String, ByVal ConnString As String) As DataTable
             Try
                 ' Both the table-name lookup and the query use ConnString, not the
                 ' ConnectionString of this instance.
+                ' The header table is looked up through ConnString, the same database the batch runs
+                ' on. This overload does not use Me.ConnectionString.
                 Dim BMA As New eBook.DataLayer.CLS_MAESTRA With {.ConnectionString = ConnString}
                 Dim MaestraName As String = BMA.GetHeaderTableName("gMaestra")
                 Dim strQuery As New StringBuilder
@@ -381,6 +410,9 @@ Namespace DataLayer
                 ' Doubling single quotes keeps each date inside one string literal. SQL Server
                 ' parses the text by its own date rules, and the yyyymmdd form reads the same
                 ' under any language setting.
+                ' The day difference sets the loop bound. Start and end two days apart give @NumFha =
+                ' 2 and three rows. An end before the start gives a negative bound, no rows, and a
+                ' result of Nothing.
                 strQuery.AppendLine(String.Format("select @NumFha = datediff(day,'{0}','{1}');", Replace(FhaInicial, "'", "''"), Replace(FhaFinal, "'", "''")))
                 ' TempDate is an ordinary table, not a # temporary table. It lives in the database
                 ' and every session can see it. The batch creates it here and drops it at the end.
@@ -398,6 +430,8 @@ Namespace DataLayer
                 strQuery.AppendLine(" Declare @CantGM As Integer;")
                 ' DATEADD(dd, 0, DATEDIFF(dd, 0, x)) cuts the time off FechaFacturacion, so an
                 ' invoice stamped late in the day still counts for that date.
+                ' DATEADD(dd, 0, DATEDIFF(dd, 0, x)) cuts a datetime back to midnight, so any time on
+                ' a day matches that day's @Fha_N.
                 strQuery.AppendLine(String.Format("    select @CantGM = count(*) from {0} where DATEADD(dd, 0, DATEDIFF(dd, 0, FechaFacturacion)) = @Fha_N AND Origen = '{1}'", MaestraName, Replace(Origen, "'", "''")))
                 strQuery.AppendLine("    SET @intFlag = @intFlag + 1;")
                 strQuery.AppendLine("	Insert into TempDate(FechaGM, CantidadGM) Values(@Fha_N, @CantGM);")
@@ -406,11 +440,15 @@ Namespace DataLayer
                 ' ESTATUS is 1 only when the day's store count equals CANTIDADERP. A day with no
                 ' row in TablaActiva joins to NULL and gets 0. Those unmatched days have a NULL
                 ' FECHAERP, so they sort first.
+                ' ESTATUS is 1 only when both counts are present and equal. A day with no ERP row has
+                ' CANTIDADERP NULL and gets 0.
                 strQuery.AppendLine("SELECT *, CONVERT(BIT, CASE WHEN TMP.CANTIDADGM = TMPERP.CANTIDADERP THEN 1 ELSE 0 END) AS ESTATUS FROM TempDate TMP ")
                 ' TablaActiva must have FECHAERP and CANTIDADERP columns. Its name is bracketed by
                 ' QuoteIdentifier.
                 strQuery.AppendLine(String.Format("LEFT OUTER JOIN {0} TMPERP", QuoteIdentifier(TablaActiva)))
                 strQuery.AppendLine("On DATEADD(dd, 0, DATEDIFF(dd, 0, TMP.FechaGM)) = DateAdd(dd, 0, DateDiff(dd, 0, TMPERP.FECHAERP))")
+                ' Days with no ERP row have a NULL FECHAERP. SQL Server sorts NULLs first in ascending
+                ' order.
                 strQuery.AppendLine("ORDER BY TMPERP.FECHAERP ASC;")
                 strQuery.AppendLine("DROP TABLE TempDate;")
 
@@ -432,6 +470,8 @@ Namespace DataLayer
         ''' <summary>
         ''' This is the same daily comparison across all origins, checked against the
         ''' COMPROBANTE_DIARIO table and read through ConnectionString.
+        ''' Same daily comparison without an Origen filter. The ERP side comes from the
+        ''' COMPROBANTE_DIARIO book's header table, and the batch runs on Me.ConnectionString.
         ''' </summary>
         Public Function GetgmCant(ByVal FhaInicial As String, ByVal FhaFinal As String) As DataTable
             Try
@@ -476,6 +516,10 @@ Namespace DataLayer
             End Try
         End Function
 
+        ''' <summary>
+        ''' No return type is declared, so this returns Object: a DataTable, or Nothing when no rows
+        ''' come back.
+        ''' </summary>
         Public Function GetNewgmCant(ByVal FhaInicial As String, ByVal FhaFinal As String)
             Try
                 Dim BMA As New eBook.DataLayer.CLS_MAESTRA
@@ -485,6 +529,9 @@ Namespace DataLayer
 
                 ' A TempDate left behind by an earlier run is dropped first, so the CREATE TABLE
                 ' below does not fail on a name that is taken.
+                ' Drops a TempDate table left by an earlier batch that stopped before its final DROP,
+                ' so the CREATE below does not fail on an existing name. TempDate is an ordinary table
+                ' in dbo, shared by every caller on the database.
                 strQuery.AppendLine("IF OBJECT_ID (N'dbo.TempDate', N'U') IS NOT NULL  BEGIN")
                 strQuery.AppendLine("	DROP TABLE TempDate;")
                 strQuery.AppendLine("END")
@@ -511,6 +558,8 @@ Namespace DataLayer
 
                 ' Grouping by day sums every ERP row for that date. A day without ERP rows reports
                 ' CANTIDADERP 0, so its ESTATUS is 1 only when the store count is also 0.
+                ' ISNULL turns a missing ERP match into 0. A day with no archive invoices and no ERP
+                ' row therefore compares 0 = 0 and gets ESTATUS 1.
                 strQuery.AppendLine("SELECT ISNULL(TMP.FechaGM, NULL) AS [FechaGM], SUM(ISNULL(TMP.CantidadGM, 0)) AS [CantidadGM], SUM(ISNULL(TMPERP.CANTIDAD, 0)) AS [CANTIDADERP], CONVERT(BIT, CASE WHEN SUM(ISNULL(TMP.CANTIDADGM, 0)) = SUM(ISNULL(TMPERP.CANTIDAD, 0)) THEN 1 ELSE 0 END) AS ESTATUS FROM TempDate TMP")
                 strQuery.AppendLine(String.Format("LEFT OUTER JOIN {0} TMPERP", TableERP))
                 strQuery.AppendLine("On DATEADD(dd, 0, DATEDIFF(dd, 0, TMP.FECHAGM)) = DateAdd(dd, 0, DateDiff(dd, 0, TMPERP.FECHA))")
@@ -533,6 +582,11 @@ Namespace DataLayer
             End Try
         End Function
 
+        ''' <summary>
+        ''' Counts are computed separately for each day instead of through a join. The archive side
+        ''' counts Clientes and Proveedores rows with NUM_DOC &gt; 0. The ERP side sums CANTIDAD for
+        ''' Clientes, Proveedores and Acreedores.
+        ''' </summary>
         Public Function GetNewgmCant_v2(ByVal FhaInicial As String, ByVal FhaFinal As String)
             Try
                 Dim BMA As New eBook.DataLayer.CLS_MAESTRA
@@ -573,6 +627,8 @@ Namespace DataLayer
                 strQuery.AppendLine(String.Format("    SELECT @CONTGM = count(*) FROM {0} WHERE DATEADD(dd, 0, DATEDIFF(dd, 0, fechafacturacion)) = @Fha_N and (origen = 'Clientes' OR Origen = 'Proveedores') AND NUM_DOC > 0;", MaestraName))
                 ' ISNULL turns a day with no ERP rows into 0 instead of NULL. The NOT NULL column
                 ' then accepts it, and the equality test above still works.
+                ' ISNULL makes a day with no ERP rows 0 instead of NULL. A day that is empty on both
+                ' sides therefore gets ESTATUS 1.
                 strQuery.AppendLine(String.Format("    SELECT @CONTERP = ISNULL(SUM(CANTIDAD), 0) FROM {0} WHERE DATEADD(dd, 0, DATEDIFF(dd, 0, fecha)) = @Fha_N and (ORIGEN = 'Clientes' OR ORIGEN = 'Proveedores' OR ORIGEN = 'Acreedores') And NUM_DOC > 0", TableERP))
                 strQuery.AppendLine("    IF @CONTGM = @CONTERP BEGIN")
                 strQuery.AppendLine("      SET @ESTATUS = 1")
@@ -604,6 +660,8 @@ Namespace DataLayer
         ''' This is the same daily loop, split by side. Customers are Clientes on both sides.
         ''' Suppliers are Proveedores in the store, and Proveedores plus Acreedores in the ERP. No
         ''' status column is returned.
+        ''' Same day loop as GetNewgmCant_v2, split by origin. ERP Acreedores are counted with
+        ''' Proveedores. No ESTATUS column is produced, so the caller compares the pairs.
         ''' </summary>
         Public Function GetNewgmCantDET(ByVal FhaInicial As String, ByVal FhaFinal As String)
             Try
@@ -678,6 +736,10 @@ Namespace DataLayer
         ''' row as a daily COMPROBANTE_DIARIO count and returns Nothing. A failure from opening the
         ''' Oracle connection onward returns an empty DataTable instead of Nothing, and in mode 1 it
         ''' also drops TablaActiva.
+        ''' Mode 1 (OptionPackage = 1) loads cancelled UUIDs from the Oracle function into the new table
+        ''' TablaActiva. It then marks the matching archive rows as cancelled and returns the per-UUID
+        ''' report. Mode 0 saves each cursor row as a COMPROBANTE_DIARIO daily total for Origen. Only 0
+        ''' and 1 have a defined path.
         ''' </summary>
         Public Function GetComprobantesOracle_SP(ByVal OptionPackage As Integer, ByVal FHAINI As Integer, ByVal FHAFIN As Integer, ByVal RFC As String, ByVal m_Servidor As String,
                                                 ByVal m_protocolo As String, ByVal m_puerto As String, ByVal m_Service_Name As String, ByVal m_database As String, ByVal m_usuario As String,
@@ -697,6 +759,10 @@ Namespace DataLayer
             ' In mode 1, TablaActiva must not already exist, because CREATE TABLE fails on a name
             ' that is taken. The table is created in the database of NewConnString.
             If OptionPackage = 1 Then
+                ' In mode 1 the working table is created before the Try, so a failure here (for
+                ' example a table of that name already existing) reaches the caller instead of
+                ' returning an empty table. FACT_UUID is its primary key, so each UUID can be stored
+                ' only once.
                 TableQuery = String.Format("CREATE TABLE [dbo].{0} ([FACT_UUID] [nvarchar](100) Not NULL PRIMARY KEY ([FACT_UUID]))", QuoteIdentifier(TablaActiva))
             End If
             If String.IsNullOrEmpty(TableQuery) = False Then
@@ -714,7 +780,12 @@ Namespace DataLayer
 
             ' The SELECT text shapes the adapter. SqlCommandBuilder derives the INSERT, UPDATE and
             ' DELETE commands from it. In mode 1 it reads the new, empty TablaActiva.
+            ' In mode 1 this reads the new, empty table only to get its schema. In mode 0 it reads the
+            ' existing COMPROBANTE_DIARIO rows for Origen between FHAINI and FHAFIN.
             Dim dataAdapter As New SqlDataAdapter(String.Format("SELECT * FROM {0}", If(OptionPackage = 1, QuoteIdentifier(TablaActiva), String.Format("{0} WHERE ORIGEN = '{1}' AND DATEADD(dd, 0, DATEDIFF(dd, 0, FECHA)) BETWEEN '{2}' AND '{3}'", TableERP, Replace(Origen, "'", "''"), FHAINI, FHAFIN))), cn)
+            ' AddWithKey copies the primary key into the DataSet. SqlCommandBuilder needs it to build
+            ' the update and delete commands. It also makes Rows.Add reject a repeated FACT_UUID from
+            ' the cursor; the per-row Catch then skips that row.
             dataAdapter.MissingSchemaAction = MissingSchemaAction.AddWithKey
 
 
@@ -739,10 +810,13 @@ Namespace DataLayer
                 cmd.Connection = CnOracle
                 ' This resolves on the Oracle side as schema.package.function, with m_database
                 ' used as the schema name.
+                ' The call target is database (schema), package and function joined with dots.
                 cmd.CommandText = String.Format("{0}.{1}.{2}", m_database, PaqueteOracle, FuncionOracle)
                 cmd.CommandType = CommandType.StoredProcedure
                 ' With BindByName set, the parameter names below must match the Oracle function's
                 ' argument names. Their order does not matter.
+                ' With BindByName the P_ parameters are matched to the Oracle function by name, not by
+                ' position. They must keep the names the function declares.
                 cmd.BindByName = True
 
                 cmd.Parameters.Add(New OracleParameter("P_FECHAINI", OracleDbType.Decimal)).Value = FHAINI
@@ -770,6 +844,9 @@ Namespace DataLayer
                             Dim BizDIOT As New WeldaTor.BusinessLayer.CLS_COMPROBANTE_DIARIO_BAL
                             ' Each row is handled on its own. An error in one row drops only that
                             ' row, and the loop goes on with the next.
+                            ' A failure on one cursor row (unreadable FECHA or CANTIDAD, duplicate
+                            ' UUID, a failed Save) is swallowed, and the loop goes on with the
+                            ' next row.
                             For Each dr As DataRow In dsDatosMisma.Tables(0).Rows
                                 Try
                                     If OptionPackage = 0 Then
@@ -778,6 +855,11 @@ Namespace DataLayer
                                         ' year, month and day. Anything shorter or non-numeric
                                         ' throws in CInt, and the row is skipped without being
                                         ' saved.
+                                        ' FECHA is read as a digit string in year-month-day order:
+                                        ' characters 1-4, 5-6 and 7-8. CLAVE is the first letter of
+                                        ' Origen, an underscore, then those parts with month and day
+                                        ' zero-padded. Month 7 and day 4 become "07" and "04", and
+                                        ' Origen "Clientes" gives the prefix "C_".
                                         Dim dtFecha As String = CStr(dr("FECHA"))
                                         Dim gmAnho As Integer = CInt(Mid(dtFecha, 1, 4))
                                         Dim gmMes As Integer = CInt(Mid(dtFecha, 5, 2))
@@ -816,6 +898,10 @@ Namespace DataLayer
                             ' dropped.
                             If OptionPackage = 1 Then
                                 'Continue with normal update processing.
+                                ' Once the connection has a pending local transaction, SqlClient
+                                ' refuses to run a command that is not enlisted in it. That is why all
+                                ' three generated commands get it. Either every UUID is inserted or
+                                ' none is.
                                 Dim tx As SqlTransaction = cn.BeginTransaction()
                                 dataAdapter.InsertCommand.Transaction = tx
                                 dataAdapter.UpdateCommand.Transaction = tx
@@ -825,6 +911,8 @@ Namespace DataLayer
                                     dataAdapter.Update(dsDatos, TablaActiva)
                                     tx.Commit()
                                 Catch ex As Exception
+                                    ' On failure the inserted UUIDs are rolled back and the working
+                                    ' table is dropped.
                                     tx.Rollback()
                                     DeteleTableTemp(TablaActiva)
                                     CnOracle.Close()
@@ -834,6 +922,8 @@ Namespace DataLayer
                             Dim TmpDIOT As New DataTable
                             ' Mode 0 always ends with Nothing here, even after rows were saved.
                             ' Only mode 1 produces a report.
+                            ' Mode 1 returns the cancellation report. Mode 0 always returns
+                            ' Nothing, even after its rows were saved.
                             If OptionPackage = 0 Then
                                 TmpDIOT = Nothing
                             Else
@@ -857,6 +947,9 @@ Namespace DataLayer
                         Return Nothing
                     End If
                 Catch ex As Exception
+                    ' Any failure after the Oracle connection opened ends with an empty DataTable (no
+                    ' columns) rather than Nothing. Callers can tell an error from a run that found no
+                    ' rows, which returns Nothing.
                     CnOracle.Close()
                     If OptionPackage = 1 Then
                         DeteleTableTemp(TablaActiva)
@@ -880,6 +973,9 @@ Namespace DataLayer
                 Dim strQuery As New StringBuilder
                 ' Here the bracketed name sits inside an N'...' literal, so its single quotes are
                 ' doubled too. "a'b" becomes [a''b] on this line and [a'b] in DROP TABLE.
+                ' The bracketed name is placed inside an N'' literal, so quotes are doubled after
+                ' bracketing. "a'b" becomes N'dbo.[a''b]'. Errors are swallowed, and the method
+                ' returns 0.
                 strQuery.AppendLine(String.Format("If OBJECT_ID (N'dbo.{0}', N'U') IS NOT NULL  BEGIN", Replace(QuoteIdentifier(TablaActiva), "'", "''")))
                 strQuery.AppendLine(String.Format("DROP TABLE {0}", QuoteIdentifier(TablaActiva)))
                 strQuery.AppendLine("END")
@@ -906,6 +1002,8 @@ Namespace DataLayer
         ''' This only reads the Oracle function and returns its first table as fetched, even when
         ''' that table is empty. On error it shows the message in a MessageBox, which needs an
         ''' interactive session, calls DeteleTableTemp and returns an empty table.
+        ''' Calls the Oracle function and returns its cursor rows without saving anything. On failure it
+        ''' shows the message in a MessageBox, drops TablaActiva and returns an empty DataTable.
         ''' </summary>
         Public Function GetComprobantesOracle_SP_TEST(ByVal OptionPackage As Integer, ByVal FHAINI As Integer, ByVal FHAFIN As Integer, ByVal RFC As String, ByVal m_Servidor As String,
                                                 ByVal m_protocolo As String, ByVal m_puerto As String, ByVal m_Service_Name As String, ByVal m_database As String, ByVal m_usuario As String,

@@ -22,6 +22,11 @@ Partial Public Class CLS_gConf_Import_SPDAL
     ''' Marks archive rows as cancelled (EstatusSAT and CANCELADO set to 1, change dates and user
     ''' stamped) when their UUID appears in TablaActiva.FACT_UUID. Rows already cancelled are
     ''' matched again, and their dates are overwritten.
+    ''' This first sets EstatusSAT = 1 on every store row whose UUID appears in
+    ''' TablaActiva.FACT_UUID, stamping GETDATE() and the user 'NASA'. It then reports one row
+    ''' per FACT_UUID and matching store row, so a UUID stored twice gives two rows. The RIGHT
+    ''' JOIN keeps UUIDs that have no store row, with NULL store columns and the message "No se
+    ''' encontró en Guardata".
     ''' </summary>
     Public Function SetEstatusgMaestra(ByVal TablaActiva As String, ByVal ConnString As String) As DataTable
         Try

@@ -1,0 +1,69 @@
+' Tests of ValbeRio's forms on the DevExpress and framework WinForms stand-ins: ribbon buttons clicked on screen run the forms' handlers.
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports LORVAVEX.MINETRA.WinForms
+Imports LORVAVEX.MINETRA.WinForms.Common
+
+<Collection("SqlServer")>
+Public Class FormsTests
+    Private Shared Function Find(Of T As Control)(root As Control, name As String) As T
+        For Each c As Control In root.Controls
+            If TypeOf c Is T AndAlso (c.Name = name OrElse c.Text = name) Then Return DirectCast(c, T)
+            Dim r = Find(Of T)(c, name)
+            If r IsNot Nothing Then Return r
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Clicks the ribbon button shown with this caption.</summary>
+    Private Shared Sub ClickRibbon(f As eBookGeneralRibbonForm, caption As String)
+        Find(Of Button)(f.RibbonControl, caption).PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub TestResultForm_ExcelButtonWritesTheGridRows_AceptarCloses()
+        Dim t As New DataTable
+        t.Columns.Add("UUID")
+        t.Columns.Add("Total", GetType(Decimal))
+        t.Rows.Add("A-1", 10.5D)
+        t.Rows.Add("B-2", 7D)
+        Dim f As New frm_Test_SP With {.dtResult = t}
+        f.Show()
+        Dim before = Directory.GetFiles(Path.GetTempPath(), "GridControl1_*.xls")
+        ClickRibbon(f, "Exportar a excel")
+        Dim xml = File.ReadAllText(Directory.GetFiles(Path.GetTempPath(), "GridControl1_*.xls").Except(before).Single())
+        Assert.Contains(">UUID<", xml)
+        Assert.Contains(">B-2<", xml)
+        Assert.Contains("ss:Type=""Number"">10.5<", xml)
+        ClickRibbon(f, "Aceptar")
+        Assert.True(f.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub ConnectionList_ModifyOpensTheCheckedRowInTheSettingsForm()
+        LORVAVEX.PROCNASA.GLOBAL.CONFIG = Nothing
+        Assert.Equal("", New WeldaTor.BusinessLayer.CLS_Execute().Login({"LORVAVEX", "XXXX", "GLC"}, AppDomain.CurrentDomain.BaseDirectory))
+        Dim f As New Forms.FenreVikConnectionListForm With {.MultiEmpresa = 1}
+        f.Show()
+        Dim view = CType(Find(Of DevExpress.XtraGrid.GridControl)(f, "ListaGridControl").MainView, DevExpress.XtraGrid.Views.Grid.GridView)
+        Dim row = Enumerable.Range(0, view.RowCount).First(Function(i) view.GetRowCellValue(i, "ORIGEN").ToString() = "CLIENTE")
+        Dim checks = CType(f.GetType().GetField("TempGridCheckMarksSelection", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), GridCheckMarksSelection)
+        checks.SelectRow(row, True)
+        Dim seen = ""
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                Dim dlg = Application.OpenForms.OfType(Of Forms.ErpConnectionSettingsForm)().FirstOrDefault()
+                                If dlg Is Nothing OrElse Not dlg.Visible Then Return
+                                tm.Stop()
+                                seen = String.Join("|", Find(Of TextBox)(dlg, "txtservidor").Text, Find(Of ComboBox)(dlg, "TipoComprobanteComboBoxEdit").Text,
+                                                   Find(Of TextBox)(dlg, "PaqueteCSPTextEdit").Text, Find(Of CheckBox)(dlg, "CheckEditMultiEmpresa").Checked)
+                                dlg.Close()
+                            End Sub
+        tm.Start()
+        ClickRibbon(f, "Modificar")
+        Assert.Equal($"{view.GetRowCellValue(row, "SERVIDOR")}|CLIENTE|{view.GetRowCellValue(row, "PaqueteCSP")}|True", seen)
+        Assert.Equal(0, checks.SelectedCount)
+        f.Close()
+    End Sub
+End Class
