@@ -81,7 +81,7 @@ Namespace DevExpress.XtraBars
         End Sub
 
         Protected Overridable Function NewLinkControl() As Control
-            Dim b As New Button With {.AutoSize = True, .MinimumSize = New Size(64, 60), .TextImageRelation = TextImageRelation.ImageAboveText}
+            Dim b As New Button With {.AutoSize = True, .MinimumSize = New Size(64, 54), .MaximumSize = New Size(104, 54), .TextImageRelation = TextImageRelation.ImageAboveText}
             AddHandler b.Click, Sub() PerformClick()
             Return b
         End Function
@@ -195,10 +195,10 @@ Namespace DevExpress.XtraBars.Ribbon
             Next
             For Each p In Pages
                 Dim tp As New TabPage(p.Text)
-                Dim flow As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .WrapContents = False}
+                Dim flow As New FlowLayoutPanel With {.Dock = DockStyle.Fill, .WrapContents = False, .AutoScroll = True}
                 For Each g In p.Groups
                     Dim box As New GroupBox With {.Text = g.Text, .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink}
-                    Dim inner As New FlowLayoutPanel With {.AutoSize = True, .WrapContents = False, .Location = New Point(3, 16)}
+                    Dim inner As New FlowLayoutPanel With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .WrapContents = False, .Location = New Point(3, 16), .Margin = Padding.Empty}
                     For Each it In g.ItemLinks
                         inner.Controls.Add(it.CreateLinkControl(LargeImages))
                     Next

@@ -206,11 +206,13 @@ Namespace DevExpress.XtraGrid.Views.Grid
             _rows = If(TryCast(source, DataView), If(t Is Nothing, Nothing, New DataView(t)))
             If _rows IsNot Nothing Then
                 If Columns.Count = 0 Then
+                    _init = True
                     Dim i = 0
                     For Each dc As DataColumn In _rows.Table.Columns
                         Columns.Add(New GridColumn With {.FieldName = dc.ColumnName, .Caption = dc.Caption, .Name = "col" & dc.ColumnName, .VisibleIndex = i})
                         i += 1
                     Next
+                    _init = False
                 End If
                 _rows.Sort = String.Join(", ", SortInfo.Where(Function(s) _rows.Table.Columns.Contains(s.Column.FieldName)).
                     Select(Function(s) "[" & s.Column.FieldName & "]" & If(s.SortOrder = DevExpress.Data.ColumnSortOrder.Descending, " DESC", "")))

@@ -1,7 +1,6 @@
 ' Stand-in for the maker's framework core (LORVAVEX.PROCNASA): global state, settings, users, SQL helper, background events, ServerZero client.
 Imports System.Data.SqlClient
 Imports System.IO
-Imports System.Net.Sockets
 
 Namespace LORVAVEX.PROCNASA
     ''' <summary>Process-wide configuration and logged-in user.</summary>
@@ -64,11 +63,7 @@ Namespace LORVAVEX.PROCNASA.BusinessLayer
         End Function
     End Class
 
-    ''' <summary>
-    ''' Client of a ServerZero monitor. Plain text lines over TCP: on connect the client sends
-    ''' "HELLO id module name description"; the server sends "requestId requestType"; the client
-    ''' answers "requestId OK Description Data ResponseDate" (fields separated by tabs).
-    ''' </summary>
+    ''' <summary>Plain stand-in for the ServerZero client (a server that commands other machines).</summary>
     Public Class CLS_ServerZeroClient
         Public Class Client_Info
             Public Property Id As String
@@ -105,49 +100,20 @@ Namespace LORVAVEX.PROCNASA.BusinessLayer
         Public Event OnServerZeroConnection(e As ConnectionStatus)
         Public Event OnResquest(sender As CLS_ServerZeroClient, e As Request)
         Private ReadOnly m_Info As Client_Info
-        Private m_Client As TcpClient
-        Private m_Writer As StreamWriter
 
         Public Sub New(info As Client_Info)
             m_Info = info
         End Sub
 
+        ' No ServerZero runs here: a connection is always reported as failed.
         Public Sub Connect(ip As String, port As Integer, timeout As Integer)
-            Dim ok As Boolean = False
-            m_Client = New TcpClient
-            Try
-                ok = m_Client.ConnectAsync(ip, port).Wait(timeout)
-            Catch ex As AggregateException
-            End Try
-            If ok Then
-                m_Writer = New StreamWriter(m_Client.GetStream()) With {.AutoFlush = True}
-                m_Writer.WriteLine(String.Join(vbTab, "HELLO", m_Info.Id, m_Info.Module, m_Info.Name, m_Info.Description))
-                Dim t As New Threading.Thread(AddressOf ReadRequests) With {.IsBackground = True}
-                t.Start(New StreamReader(m_Client.GetStream()))
-            End If
-            RaiseEvent OnServerZeroConnection(New ConnectionStatus With {.IsConnected = ok})
-        End Sub
-
-        Private Sub ReadRequests(reader As Object)
-            Try
-                Dim line As String = CType(reader, StreamReader).ReadLine()
-                Do While line IsNot Nothing
-                    Dim f = line.Split(vbTab(0))
-                    RaiseEvent OnResquest(Me, New Request With {.Id = f(0), .ResquestType = CType([Enum].Parse(GetType(eRequestType), f(1), True), eRequestType)})
-                    line = CType(reader, StreamReader).ReadLine()
-                Loop
-            Catch ex As IOException ' the connection was closed
-            Catch ex As ObjectDisposedException
-            End Try
+            RaiseEvent OnServerZeroConnection(New ConnectionStatus With {.IsConnected = False})
         End Sub
 
         Public Sub SendResponse(r As Response)
-            m_Writer.WriteLine(String.Join(vbTab, r.Id, r.OK, r.Description, r.Data, r.ResponseDate.ToString("o")))
         End Sub
 
         Public Sub Disconnect()
-            If m_Client IsNot Nothing Then m_Client.Close()
-            m_Client = Nothing
         End Sub
     End Class
 End Namespace

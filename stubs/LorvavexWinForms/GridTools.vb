@@ -17,9 +17,7 @@ Namespace LORVAVEX.MINETRA.WinForms.Common
             AddHandler view.Display.CellContentClick, Sub(s, e)
                                                           If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 AndAlso view.Display.Columns(e.ColumnIndex).Name = ColName Then SelectRow(e.RowIndex, Not IsRowSelected(e.RowIndex))
                                                       End Sub
-            AddHandler view.Display.CellFormatting, Sub(s, e)
-                                                        If e.RowIndex >= 0 AndAlso view.Display.Columns(e.ColumnIndex).Name = ColName Then e.Value = IsRowSelected(e.RowIndex)
-                                                    End Sub
+            AddHandler view.Display.DataBindingComplete, Sub() ShowChecks()
             AddColumn()
         End Sub
 
@@ -27,6 +25,7 @@ Namespace LORVAVEX.MINETRA.WinForms.Common
             If _view.Display.Columns.Contains(ColName) Then Return
             _view.Display.Columns.Insert(0, New DataGridViewCheckBoxColumn With {.Name = ColName, .HeaderText = "", .Width = 30, .ReadOnly = True,
                                          .AutoSizeMode = DataGridViewAutoSizeColumnMode.None})
+            ShowChecks()
         End Sub
 
         Public ReadOnly Property SelectedCount As Integer
@@ -48,12 +47,19 @@ Namespace LORVAVEX.MINETRA.WinForms.Common
             If r Is Nothing Then Return
             If [select] AndAlso Not _rows.Contains(r) Then _rows.Add(r)
             If Not [select] Then _rows.Remove(r)
-            _view.Display.Invalidate()
+            ShowChecks()
         End Sub
 
         Public Sub ClearSelection()
             _rows.Clear()
-            _view.Display.Invalidate()
+            ShowChecks()
+        End Sub
+
+        Private Sub ShowChecks()
+            If Not _view.Display.Columns.Contains(ColName) Then Return
+            For Each r As DataGridViewRow In _view.Display.Rows
+                r.Cells(ColName).Value = IsRowSelected(r.Index)
+            Next
         End Sub
     End Class
 

@@ -40,6 +40,7 @@ Namespace LORVAVEX.MINETRA.WinForms
 
         ''' <summary>Shows msg in the status line ("" clears it).</summary>
         Public Sub SetProgramMessage(msg As String)
+            If InvokeRequired Then Invoke(New Action(Of String)(AddressOf SetProgramMessage), msg) : Return
             ProgramMessageBarStaticItem.Caption = msg
             RibbonStatusBar.Refresh()
         End Sub

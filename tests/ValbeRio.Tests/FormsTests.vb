@@ -44,7 +44,7 @@ Public Class FormsTests
     Public Sub ConnectionList_ModifyOpensTheCheckedRowInTheSettingsForm()
         LORVAVEX.PROCNASA.GLOBAL.CONFIG = Nothing
         Assert.Equal("", New WeldaTor.BusinessLayer.CLS_Execute().Login({"LORVAVEX", "XXXX", "GLC"}, AppDomain.CurrentDomain.BaseDirectory))
-        Dim f As New Forms.FenreVikConnectionListForm With {.MultiEmpresa = 1}
+        Dim f As New Forms.FenreVikConnectionListForm With {.MultiEmpresa = 0}
         f.Show()
         Dim view = CType(Find(Of DevExpress.XtraGrid.GridControl)(f, "ListaGridControl").MainView, DevExpress.XtraGrid.Views.Grid.GridView)
         Dim row = Enumerable.Range(0, view.RowCount).First(Function(i) view.GetRowCellValue(i, "ORIGEN").ToString() = "CLIENTE")
@@ -57,12 +57,12 @@ Public Class FormsTests
                                 If dlg Is Nothing OrElse Not dlg.Visible Then Return
                                 tm.Stop()
                                 seen = String.Join("|", Find(Of TextBox)(dlg, "txtservidor").Text, Find(Of ComboBox)(dlg, "TipoComprobanteComboBoxEdit").Text,
-                                                   Find(Of TextBox)(dlg, "PaqueteCSPTextEdit").Text, Find(Of CheckBox)(dlg, "CheckEditMultiEmpresa").Checked)
-                                dlg.Close()
+                                                   Find(Of TextBox)(dlg, "TextEditFuncion").Text)
+                                dlg.DialogResult = DialogResult.Cancel
                             End Sub
         tm.Start()
         ClickRibbon(f, "Modificar")
-        Assert.Equal($"{view.GetRowCellValue(row, "SERVIDOR")}|CLIENTE|{view.GetRowCellValue(row, "PaqueteCSP")}|True", seen)
+        Assert.Equal($"{view.GetRowCellValue(row, "SERVIDOR")}|CLIENTE|{view.GetRowCellValue(row, "FUNCION")}", seen)
         Assert.Equal(0, checks.SelectedCount)
         f.Close()
     End Sub

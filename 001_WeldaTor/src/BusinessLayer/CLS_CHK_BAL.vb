@@ -43,8 +43,7 @@ Namespace BusinessLayer
                     table = "H_" & book.Key
                     estatus = "Actualizado"
                 End If
-                h("@TABLE") = table
-                If IsDBNull(SqlHelper.ExecuteScalar("SELECT OBJECT_ID(@TABLE, N'U')", h, cs, 0)) Then
+                If IsDBNull(SqlHelper.ExecuteScalar(String.Format("SELECT OBJECT_ID(N'dbo.[{0}]', N'U')", table.Replace("'", "''")), cs)) Then
                     SqlHelper.ExecuteNonQuery(String.Format("CREATE TABLE [{0}] ({1})", table, String.Join(", ", book.Value)), cs)
                     estatus = "Creado"
                 Else

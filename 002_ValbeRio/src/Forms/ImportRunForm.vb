@@ -20,11 +20,13 @@ Namespace Forms
 
         Private Sub ImportRunForm_Load(sender As Object, e As EventArgs) Handles Me.Load
             FormNameBarStaticItem.Caption = Me.Name
+            ' The form has no ribbon commands: Aceptar sits beside the dates.
+            RibbonControl.Visible = False
             If m_EsConsulta = 1 Then
                 Text = "Rango de fechas"
                 GridControl1.Visible = False
                 ErroresTextBox.Visible = False
-                Height = Height - GridControl1.Height
+                ClientSize = New Size(530, FiltroPanel.Height + 30)
             ElseIf Test = 1 Then
                 Text = "Prueba de conexión ERP"
             End If
@@ -53,6 +55,7 @@ Namespace Forms
                 Else
                     Dim errores As String = String.Empty
                     GridControl1.DataSource = Importa(errores)
+                    GridView1.BestFitColumns()
                     ErroresTextBox.Text = errores
                     ErroresTextBox.Visible = errores <> ""
                 End If

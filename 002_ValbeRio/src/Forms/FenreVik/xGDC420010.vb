@@ -23,10 +23,12 @@ Namespace Forms.FenreVik
             Text = "Agregar usuarios"
             ClientSize = New Size(640, 420)
             StartPosition = FormStartPosition.CenterScreen
+            RibbonControl.Visible = False
             UsuariosGridControl.MainView = UsuariosGridView
             UsuariosGridControl.ViewCollection.Add(UsuariosGridView)
             UsuariosGridView.GridControl = UsuariosGridControl
             UsuariosGridView.OptionsBehavior.ReadOnly = True
+            UsuariosGridView.OptionsView.ColumnAutoWidth = True
             Dim datos As New TableLayoutPanel With {.Dock = DockStyle.Top, .Height = 64, .ColumnCount = 5, .RowCount = 2}
             For Each caption As String In {"Usuario", "Nombre", "Contraseña", "Puesto", ""}
                 datos.Controls.Add(New Label With {.Text = caption, .AutoSize = True})
