@@ -19,6 +19,8 @@ Public Class Server
 
     Public Shared Function Start(port As Integer, dataDir As String) As Server
         Dim s As New Server, seed = Path.Combine(Path.GetDirectoryName(New Uri(GetType(Server).Assembly.CodeBase).LocalPath), "seed")
+        s.Listener = New TcpListener(IPAddress.Loopback, port)
+        s.Listener.Start()   ' first, so a port in use fails before the data of the server holding it is touched
         If String.IsNullOrEmpty(dataDir) Then dataDir = Path.Combine(Path.GetTempPath(), "sqlstandin-" & port)
         Directory.CreateDirectory(dataDir)
         For Each f In File.ReadAllLines(Path.Combine(seed, "logins.txt")).Select(Function(l) l.Split(ControlChars.Tab)).Where(Function(x) x.Length >= 3)
@@ -33,12 +35,14 @@ Public Class Server
             Using e As New Engine(s.DbFiles(db))
                 e.Run("PRAGMA journal_mode=WAL", Nothing, True)
                 For Each batch In Text.RegularExpressions.Regex.Split(File.ReadAllText(sqlFile), "^\s*GO\s*$", Text.RegularExpressions.RegexOptions.Multiline Or Text.RegularExpressions.RegexOptions.IgnoreCase)
-                    If batch.Trim() <> "" Then e.Run(batch, Nothing)
+                    Try
+                        If batch.Trim() <> "" Then e.Run(batch, Nothing)
+                    Catch ex As Exception
+                        Throw New Exception("seed " & Path.GetFileName(sqlFile) & ": " & ex.Message, ex)
+                    End Try
                 Next
             End Using
         Next
-        s.Listener = New TcpListener(IPAddress.Loopback, port)
-        s.Listener.Start()
         Call New Thread(AddressOf s.AcceptLoop) With {.IsBackground = True}.Start()
         Return s
     End Function
@@ -167,6 +171,7 @@ Friend Class Session
             Done(&HFD, 2, 0, 0)
             Return False
         End If
+        db = Srv.DbFiles.Keys.First(Function(k) k.Equals(db, StringComparison.OrdinalIgnoreCase))
         Eng = New Engine(Srv.DbFiles(db))
         PacketSize = Math.Max(512, Math.Min(32767, BitConverter.ToInt32(m, 8)))
         EnvChange(1, db, "master")

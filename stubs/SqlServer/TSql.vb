@@ -58,17 +58,10 @@ Friend Class Engine : Implements IDisposable
         Dim fns As New Dictionary(Of String, Func(Of Object(), Object)) From {
             {"tdt", Function(a) Conv("datetime", a(0))},
             {"tconv", Function(a) Conv(CStr(a(0)), a(1), If(a.Length > 2, CInt(Conv("int", a(2))), 0))},
-            {"ttryconv", Function(a) Conv(CStr(a(0)), a(1), If(a.Length > 2, CInt(Conv("int", a(2))), 0), True)},
             {"tgetdate", Function(a) Date.Now.ToString(Fmt, Inv)},
             {"tdateadd", Function(a) DateCalc("add", CStr(a(0)), a(1), a(2))},
             {"tdatediff", Function(a) DateCalc("diff", CStr(a(0)), a(1), a(2))},
-            {"tdatepart", Function(a) DateCalc("part", CStr(a(0)), a(1), 0)},
-            {"tlen", Function(a) If(IsNull(a(0)), DBNull.Value, CObj(CLng(Str(a(0)).TrimEnd().Length)))},
-            {"tleft", Function(a) If(IsNull(a(0)), DBNull.Value, CObj(Left(Str(a(0)), CInt(Conv("int", a(1))))))},
-            {"tright", Function(a) If(IsNull(a(0)), DBNull.Value, CObj(Right(Str(a(0)), CInt(Conv("int", a(1))))))},
-            {"tcharindex", Function(a) If(IsNull(a(1)), DBNull.Value, CObj(CLng(Str(a(1)).IndexOf(Str(a(0)), If(a.Length > 2, CInt(Conv("int", a(2))) - 1, 0), StringComparison.OrdinalIgnoreCase) + 1)))},
-            {"tnewid", Function(a) Guid.NewGuid().ToString().ToUpperInvariant()},
-            {"concat", Function(a) String.Concat(a.Select(Function(x) If(IsNull(x), "", Str(x))))}}
+            {"tdatepart", Function(a) DateCalc("part", CStr(a(0)), a(1), 0)}}
         For Each f In fns
             Conn.CreateFunction(f.Key, f.Value)
         Next
@@ -280,10 +273,17 @@ Friend Class Engine : Implements IDisposable
             Case "SELECT" : SelectStmt(t)
             Case "INSERT", "UPDATE", "DELETE", "TRUNCATE"
                 Dim into = IsW(t, 1, "INTO")
-                RowCount = NonQuery(If(h = "UPDATE", UpdateSql(t), If(h = "DELETE", DeleteSql(t), If(h = "TRUNCATE", "DELETE FROM " & Tr(t, 2, t.Count), If(into, "", "INSERT INTO ") & Tr(t, If(into, 0, 1), t.Count)))))
+                RowCount = NonQuery(If(h = "UPDATE", UpdateSql(t), If(h = "DELETE", "DELETE FROM " & Tr(t, If(IsW(t, 1, "FROM"), 2, 1), t.Count), If(h = "TRUNCATE", "DELETE FROM " & Tr(t, 2, t.Count), If(into, "", "INSERT INTO ") & Tr(t, If(into, 0, 1), t.Count)))))
                 If Not NoCount Then Outputs.Add(New Long() {If(h = "INSERT", &HC3, If(h = "UPDATE", &HC5, &HC4)), RowCount})
             Case "CREATE"
                 If IsW(t, 1, "TABLE") Then CreateTable(t) Else NonQuery(Tr(t.Where(Function(x) x.U <> "CLUSTERED" AndAlso x.U <> "NONCLUSTERED").ToList(), 0, -1))
+            Case "ALTER"
+                Dim add = FindTop(t, "ADD", 0), dates As New List(Of String)
+                If add < 0 OrElse IsW(t, add + 1, "CONSTRAINT") Then NonQuery(Tr(t, 0, t.Count)) : Return
+                For Each d In SplitTop(t, add + 1, -1, ",")
+                    NonQuery("ALTER TABLE [" & t(add - 1).T & "] ADD COLUMN " & ColDef(d, dates))
+                Next
+                dates.ForEach(Sub(c) DateTriggers(t(add - 1).T, c))
             Case "DROP"
                 Dim ifx = IsW(t, 2, "IF")
                 For Each nm In SplitTop(t, If(ifx, 4, 2), -1, ",")
@@ -300,10 +300,6 @@ Friend Class Engine : Implements IDisposable
                 If TranCount = 0 Then Throw New SqlErr(3903, "The ROLLBACK TRANSACTION request has no corresponding BEGIN TRANSACTION.")
                 TranCount = 0 : NonQuery("ROLLBACK")
             Case "RETURN", "BREAK", "CONTINUE" : Throw New Signal With {.Kind = h}
-            Case "RAISERROR", "THROW"
-                Dim thr = h = "THROW", a = SplitTop(t, If(thr, 1, 2), If(thr, -1, MatchParen(t, 1)), ",")
-                If a(0).Count = 0 Then Throw New SqlErr(ErrNum, ErrMsg)
-                Throw New SqlErr(If(thr, CInt(Conv("int", Eval(a(0), 0))), 50000), Str(Eval(a(If(thr, 1, 0)), 0)))
             Case "PRINT", "SAVE", "USE"
             Case Else : NonQuery(Tr(t, 0, t.Count))
         End Select
@@ -335,11 +331,6 @@ Friend Class Engine : Implements IDisposable
             End Using
             Return
         End If
-        Dim into = FindTop(t, "INTO", 1)
-        If into > 0 Then
-            RowCount = NonQuery("CREATE " & If(t(into + 1).T.StartsWith("#"), "TEMP ", "") & "TABLE " & Tr(t, into + 1, into + 2) & " AS SELECT " & Tr(t, 1, into) & Tr(t, into + 2, t.Count))
-            Return
-        End If
         ' column types named by CONVERT/CAST or a lone variable, and the names SQL Server gives (written name, "" for an unnamed expression)
         Dim hints As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase), byPos As New List(Of String()), star = False
         For Each it In SplitTop(t, i, listEnd, ",")
@@ -347,8 +338,8 @@ Friend Class Engine : Implements IDisposable
             If it.Last.T = "*" Then star = True
             Dim n = it.Count, hasAlias = n >= 2 AndAlso (it(n - 1).K = "w"c OrElse it(n - 1).K = "q"c) AndAlso it(n - 1).U <> "END" AndAlso it(n - 2).T <> "." AndAlso (it(n - 2).U = "AS" OrElse it(n - 2).T = ")" OrElse it(n - 2).K <> "p"c)
             Dim e = If(hasAlias, n - If(it(n - 2).U = "AS", 2, 1), n), hint As String = Nothing
-            If e > 2 AndAlso it(0).U.EndsWith("CONVERT") Then hint = TypeText(it, 2, SplitTop(it, 2, e, ",")(0).Count + 2)
-            If e > 2 AndAlso it(0).U.EndsWith("CAST") AndAlso it(e - 1).T = ")" Then hint = TypeText(it, it.FindLastIndex(e - 1, Function(x) x.U = "AS") + 1, e - 1)
+            If e > 2 AndAlso it(0).U = "CONVERT" Then hint = TypeText(it, 2, SplitTop(it, 2, e, ",")(0).Count + 2)
+            If e > 2 AndAlso it(0).U = "CAST" AndAlso it(e - 1).T = ")" Then hint = TypeText(it, it.FindLastIndex(e - 1, Function(x) x.U = "AS") + 1, e - 1)
             If e = 1 AndAlso it(0).U.StartsWith("@") AndAlso Not it(0).U.StartsWith("@@") Then hint = GetVar(it(0)).Type
             Dim isCol = e = 1 AndAlso (it(0).K = "q"c OrElse it(0).K = "w"c) AndAlso Not it(0).U.StartsWith("@") OrElse e >= 3 AndAlso it(e - 2).T = "."
             If hasAlias AndAlso hint IsNot Nothing Then hints(it(n - 1).T) = hint
@@ -492,44 +483,39 @@ Friend Class Engine : Implements IDisposable
         Return sb.ToString()
     End Function
 
-    Private Function DeleteSql(t As List(Of Tok)) As String
-        Dim i = If(IsW(t, 1, "FROM"), 2, 1), fromI = FindTop(t, "FROM", i)
-        If fromI < 0 Then Return "DELETE FROM " & Tr(t, i, t.Count)
-        Dim whereI = FindTop(t, "WHERE", fromI), table As List(Of Tok) = Nothing, als As String = Nothing
-        Target(FromItems(t, fromI + 1, If(whereI < 0, t.Count, whereI)), t(fromI - 1).T, table, als)
-        Return "DELETE FROM " & Tr(table, 0, -1) & " WHERE rowid IN (SELECT [" & als & "].rowid " & Tr(t, fromI, t.Count) & ")"
-    End Function
-
-    ''' <summary>CREATE TABLE with T-SQL types and a PRIMARY KEY (...) written without a comma; date columns get triggers that store them as yyyy-MM-dd HH:mm:ss.fff text.</summary>
+    ''' <summary>CREATE TABLE with T-SQL column definitions; a PRIMARY KEY (...) may follow the last column without a comma.</summary>
     Private Sub CreateTable(t As List(Of Tok))
-        Dim open = t.FindIndex(Function(x) x.T = "("), close = MatchParen(t, open)
-        Dim name = t(open - 1).T, temp = If(name.StartsWith("#"), "TEMP ", ""), tn = "[" & name & "]", cols As New List(Of String), cons As New List(Of String), dates As New List(Of String)
+        Dim open = t.FindIndex(Function(x) x.T = "("), close = MatchParen(t, open), name = t(open - 1).T, cols As New List(Of String), cons As New List(Of String), dates As New List(Of String)
         For Each d In SplitTop(t, open + 1, close, ",")
             d = d.Where(Function(x) x.U <> "CLUSTERED" AndAlso x.U <> "NONCLUSTERED").ToList()
-            If d(0).K = "w"c AndAlso {"CONSTRAINT", "PRIMARY", "UNIQUE", "FOREIGN", "CHECK"}.Contains(d(0).U) Then
-                Dim w = d.FindIndex(Function(x) x.U = "WITH" OrElse x.U = "ON")
-                cons.Add(Tr(d, 0, If(w > 0, w, d.Count))) : Continue For
-            End If
-            Dim te = If(d.Count > 2 AndAlso d(2).T = "(", MatchParen(d, 2) + 1, 2), typ = TypeText(d, 1, te)
-            Dim rest = d.Skip(te).ToList(), pk = rest.FindIndex(Function(x) x.U = "PRIMARY"), ident = rest.FindIndex(Function(x) x.U = "IDENTITY")
-            If pk >= 0 AndAlso pk + 2 < rest.Count AndAlso rest(pk + 2).T = "(" Then cons.Add(Tr(rest, pk, rest.Count)) : rest = rest.Take(pk).ToList()
-            If ident >= 0 Then rest.RemoveRange(ident, If(ident + 1 < rest.Count AndAlso rest(ident + 1).T = "(", MatchParen(rest, ident + 1) - ident + 1, 1))
-            Dim isDate = Regex.IsMatch(typ, "^(date|datetime|datetime2|smalldatetime)\b")
-            If isDate Then dates.Add(d(0).T)
-            cols.Add("[" & d(0).T & "] " & If(isDate, "DATETEXT", typ.Replace("(max)", "(-1)")) & " " & Tr(rest, 0, -1) & If((typ.Contains("char") OrElse typ.Contains("text")) AndAlso Not rest.Any(Function(x) x.U = "COLLATE"), " COLLATE TSQL", ""))
+            Dim pk = d.FindIndex(Function(x) x.U = "PRIMARY"), w = d.FindIndex(Function(x) x.U = "WITH" OrElse x.U = "ON")
+            If d(0).K = "w"c AndAlso {"CONSTRAINT", "PRIMARY", "UNIQUE", "FOREIGN", "CHECK"}.Contains(d(0).U) Then cons.Add(Tr(d, 0, If(w > 0, w, d.Count))) : Continue For
+            If pk > 1 AndAlso pk + 2 < d.Count AndAlso d(pk + 2).T = "(" Then cons.Add(Tr(d, pk, d.Count)) : d = d.Take(pk).ToList()
+            cols.Add(ColDef(d, dates))
         Next
-        NonQuery("CREATE " & temp & "TABLE " & tn & " (" & String.Join(", ", cols.Concat(cons)) & ")")
-        If dates.Count = 0 Then Return
-        Dim fix = String.Join(", ", dates.Select(Function(c) "[" & c & "] = tdt([" & c & "])")), cnd = String.Join(" OR ", dates.Select(Function(c) "NEW.[" & c & "] IS NOT tdt(NEW.[" & c & "])"))
+        NonQuery("CREATE " & If(name.StartsWith("#"), "TEMP ", "") & "TABLE [" & name & "] (" & String.Join(", ", cols.Concat(cons)) & ")")
+        dates.ForEach(Sub(c) DateTriggers(name, c))
+    End Sub
+
+    ''' <summary>A column definition for SQLite: date types become DATETEXT (kept as text by triggers), text types compare case-insensitively.</summary>
+    Private Function ColDef(d As List(Of Tok), dates As List(Of String)) As String
+        Dim te = If(d.Count > 2 AndAlso d(2).T = "(", MatchParen(d, 2) + 1, 2), typ = TypeText(d, 1, te), rest = d.Skip(te).ToList()
+        Dim isDate = Regex.IsMatch(typ, "^(date|datetime|datetime2|smalldatetime)\b")
+        If isDate Then dates.Add(d(0).T)
+        Return "[" & d(0).T & "] " & If(isDate, "DATETEXT", typ.Replace("(max)", "(-1)")) & " " & Tr(rest, 0, -1) & If((typ.Contains("char") OrElse typ.Contains("text")) AndAlso Not rest.Any(Function(x) x.U = "COLLATE"), " COLLATE TSQL", "")
+    End Function
+
+    ''' <summary>Triggers that store a date column as yyyy-MM-dd HH:mm:ss.fff text, whatever form the value came in.</summary>
+    Private Sub DateTriggers(table As String, c As String)
         For Each ev In {"INSERT", "UPDATE"}
-            NonQuery("CREATE " & temp & "TRIGGER [" & name & "_" & ev & "] AFTER " & ev & " ON " & tn & " WHEN " & cnd & " BEGIN UPDATE " & tn & " SET " & fix & " WHERE rowid = NEW.rowid; END")
+            NonQuery(String.Format("CREATE {0}TRIGGER [{1}_{2}_{3}] AFTER {3} ON [{1}] WHEN NEW.[{2}] IS NOT tdt(NEW.[{2}]) BEGIN UPDATE [{1}] SET [{2}] = tdt([{2}]) WHERE rowid = NEW.rowid; END", If(table.StartsWith("#"), "TEMP ", ""), table, c, ev))
         Next
     End Sub
 
     ''' <summary>Rewrites tokens a..b of T-SQL as SQLite text; variables become parameters.</summary>
     Friend Function Tr(t As List(Of Tok), a As Integer, b As Integer) As String
         If b < 0 Then b = t.Count
-        Dim sb As New StringBuilder, between = False, depth = 0, limits As New Stack(Of KeyValuePair(Of Integer, String)), i = a
+        Dim sb As New StringBuilder, between = False, i = a
         While i < b
             Dim k = t(i), nx = If(i + 1 < b, t(i + 1), Nothing), pv = If(i > a, t(i - 1), Nothing), s = k.T, u = k.U
             Select Case k.K
@@ -543,17 +529,12 @@ Friend Class Engine : Implements IDisposable
                     If u = "DBO" AndAlso nx IsNot Nothing AndAlso nx.T = "." Then i += 2 : Continue While
                     s = "[" & s & "]"
                 Case "p"c
-                    If s = "(" Then depth += 1
-                    If s = ")" Then
-                        If limits.Count > 0 AndAlso limits.Peek().Key = depth Then s = " LIMIT " & limits.Pop().Value & " )"
-                        depth -= 1
-                    End If
                     If s = "+" AndAlso (IsText(t, i - 1, -1) OrElse IsText(t, i + 1, 1)) Then s = "||"
                 Case "w"c
                     If u = "DBO" AndAlso nx IsNot Nothing AndAlso nx.T = "." Then i += 2 : Continue While
                     If nx IsNot Nothing AndAlso nx.T = "." AndAlso i + 2 < b AndAlso (t(i + 2).U = "DBO" OrElse t(i + 2).T = ".") Then i += If(t(i + 2).T = ".", 3, 2) : Continue While
                     If u.StartsWith("@@") Then
-                        s = If(u = "@@ROWCOUNT", RowCount.ToString(), If(u = "@@TRANCOUNT", TranCount.ToString(), If(u = "@@IDENTITY", "last_insert_rowid()", If(u = "@@SPID", "51", "0"))))
+                        s = If(u = "@@ROWCOUNT", RowCount.ToString(), If(u = "@@TRANCOUNT", TranCount.ToString(), "0"))
                     ElseIf u.StartsWith("@") Then
                         GetVar(k) : Used.Add(u) : s = u
                     ElseIf u.StartsWith("#") Then
@@ -562,17 +543,14 @@ Friend Class Engine : Implements IDisposable
                         Select Case u
                             Case "ISNULL" : s = "IFNULL"
                             Case "GETDATE", "SYSDATETIME", "GETUTCDATE", "SYSUTCDATETIME" : s = "tgetdate"
-                            Case "LEN", "LEFT", "RIGHT", "CHARINDEX", "NEWID" : s = "t" & u.ToLowerInvariant()
-                            Case "SUBSTRING" : s = "substr"
-                            Case "SCOPE_IDENTITY" : s = "last_insert_rowid"
                             Case "DATEADD", "DATEDIFF", "DATEPART" : s = "t" & u.ToLowerInvariant() & "('" & t(i + 2).T & "'" : i += 2
                             Case "YEAR", "MONTH", "DAY" : s = "tdatepart('" & u & "'," : i += 1
-                            Case "CONVERT", "TRY_CONVERT"
+                            Case "CONVERT"
                                 Dim c = SplitTop(t, i + 2, MatchParen(t, i + 1), ",")(0).Count + i + 2
-                                s = If(u = "CONVERT", "tconv", "ttryconv") & "('" & TypeText(t, i + 2, c) & "'," : i = c
-                            Case "CAST", "TRY_CAST"
+                                s = "tconv('" & TypeText(t, i + 2, c) & "'," : i = c
+                            Case "CAST"
                                 Dim c = MatchParen(t, i + 1), asI = t.FindLastIndex(c, c - i, Function(x) x.U = "AS")
-                                s = If(u = "CAST", "tconv", "ttryconv") & "('" & TypeText(t, asI + 1, c) & "', " & Tr(t, i + 2, asI) & ")" : i = c
+                                s = "tconv('" & TypeText(t, asI + 1, c) & "', " & Tr(t, i + 2, asI) & ")" : i = c
                             Case "OBJECT_ID"
                                 Dim nm = t(i + 2).T
                                 nm = nm.Substring(nm.LastIndexOf("."c) + 1).Trim("["c, "]"c).Replace("'", "''")
@@ -586,21 +564,12 @@ Friend Class Engine : Implements IDisposable
                         s = "COLLATE TSQL" : i += 1
                     ElseIf u = "CURRENT_TIMESTAMP" Then
                         s = "tgetdate()"
-                    ElseIf u = "TOP" AndAlso pv IsNot Nothing AndAlso (pv.U = "SELECT" OrElse pv.U = "DISTINCT") Then
-                        Dim e = If(nx.T = "(", MatchParen(t, i + 1) + 1, i + 2)
-                        limits.Push(New KeyValuePair(Of Integer, String)(depth, Tr(t, i + 1, e)))
-                        s = "" : i = e - 1
-                    ElseIf u = "WITH" AndAlso nx IsNot Nothing AndAlso nx.T = "(" AndAlso i + 2 < b AndAlso t(i + 2).U = "NOLOCK" Then
-                        s = "" : i = MatchParen(t, i + 1)
                     ElseIf u = "BETWEEN" Then
                         between = True
                     End If
             End Select
             sb.Append(s).Append(" "c)
             i += 1
-        End While
-        While limits.Count > 0
-            sb.Append(" LIMIT ").Append(limits.Pop().Value)
         End While
         Return sb.ToString()
     End Function
@@ -616,8 +585,8 @@ Friend Class Engine : Implements IDisposable
             Loop While depth > 0 AndAlso f > 0
             k = t(f)
         End If
-        If k.U.EndsWith("CONVERT") OrElse k.U.EndsWith("CAST") Then Return t.Skip(f).Take(MatchParen(t, f + 1) - f).Any(Function(x) x.U.Contains("CHAR"))
-        Return k.K = "s"c OrElse {"LEFT", "RIGHT", "SUBSTRING", "REPLACE", "UPPER", "LOWER", "LTRIM", "RTRIM", "CONCAT"}.Contains(k.U) OrElse (Vars.ContainsKey(k.U) AndAlso Vars(k.U).Type.Contains("char"))
+        If k.U = "CONVERT" OrElse k.U = "CAST" Then Return t.Skip(f).Take(MatchParen(t, f + 1) - f).Any(Function(x) x.U.Contains("CHAR"))
+        Return k.K = "s"c OrElse {"REPLACE", "UPPER", "LOWER", "LTRIM", "RTRIM"}.Contains(k.U) OrElse (Vars.ContainsKey(k.U) AndAlso Vars(k.U).Type.Contains("char"))
     End Function
 
     ' ---------- SQLite access ----------
@@ -699,7 +668,7 @@ Friend Class Engine : Implements IDisposable
     End Function
 
     ''' <summary>CONVERT/CAST and assignment to a declared type, on SQLite values.</summary>
-    Friend Shared Function Conv(typ As String, v As Object, Optional style As Integer = 0, Optional tryOnly As Boolean = False) As Object
+    Friend Shared Function Conv(typ As String, v As Object, Optional style As Integer = 0) As Object
         If IsNull(v) Then Return DBNull.Value
         Dim m = Regex.Match(typ.ToLowerInvariant(), "^([a-z_0-9]+)(?:\((-?\d+|max)(?:,(\d+))?\))?")
         Dim b = m.Groups(1).Value, n = If(m.Groups(2).Value = "" OrElse m.Groups(2).Value = "max", -1, CInt(m.Groups(2).Value)), num = If(TypeOf v Is String, CStr(v).Trim(), v)
@@ -722,8 +691,6 @@ Friend Class Engine : Implements IDisposable
                     Return If(n > 0 AndAlso s.Length > n, s.Substring(0, n), s)
             End Select
             Return v
-        Catch ex As Exception When tryOnly
-            Return DBNull.Value
         Catch ex As Exception When Not TypeOf ex Is SqlErr
             Throw New SqlErr(245, "Conversion failed when converting the value '" & Str(v) & "' to data type " & b & ".")
         End Try

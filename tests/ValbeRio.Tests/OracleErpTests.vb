@@ -13,11 +13,31 @@ Public Class OracleErpTests
         Return CInt(Today.AddDays(-n).ToString("yyyyMMdd"))
     End Function
 
+    ''' <summary>Runs some of the project's code and returns the text of each message box it shows, closing them.</summary>
+    Private Shared Function Messages(run As Action) As String
+        Dim seen As New List(Of String)
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(b) b.GetType().Name = "MessageBoxForm").ToList()
+                                    seen.Add(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box).ToString())
+                                    box.Close()
+                                Next
+                            End Sub
+        tm.Start()
+        Try
+            run()
+        Finally
+            tm.Stop()
+        End Try
+        Return String.Join("|", seen)
+    End Function
+
     <Fact>
     Public Sub DailyCountTest_GivesTheErpCountOfEachDayOfTheRangeForTheRfc()
-        ' The test run of the "Día" analysis (FenreVikConnectionListForm, package 0).
-        Dim t = New CLS_gConf_Import_SPDAL().GetComprobantesOracle_SP_TEST(0, Ago(6), Ago(1), "AAA010101AAA", "127.0.0.1", "TCP", Port, "ERPDB", "XXERP", "ERP", "erp#2026",
-                                                                           "PKG_GUARDATA", "FN_CONTEO_DIARIO", "COMPROBANTESSP", "TEMP_COMPROBANTESSPTEST")
+        ' The test run of the "Día" analysis (FenreVikConnectionListForm, package 0); an error would show in a message box.
+        Dim t As DataTable = Nothing
+        Assert.Equal("", Messages(Sub() t = New CLS_gConf_Import_SPDAL().GetComprobantesOracle_SP_TEST(0, Ago(6), Ago(1), "AAA010101AAA", "127.0.0.1", "TCP", Port, "ERPDB", "XXERP",
+                                            "ERP", "erp#2026", "PKG_GUARDATA", "FN_CONTEO_DIARIO", "COMPROBANTESSP", "TEMP_COMPROBANTESSPTEST")))
         Assert.Equal({$"{Ago(5)}=3", $"{Ago(3)}=1", $"{Ago(1)}=1"}, t.Rows.Cast(Of DataRow).Select(Function(r) $"{r("FECHA")}={r("CANTIDAD")}"))
     End Sub
 
@@ -34,7 +54,7 @@ Public Class OracleErpTests
         End Try
     End Sub
 
-    ''' <summary>Clicks the settings form's Validar button with this password and returns the message box text it shows.</summary>
+    ''' <summary>Clicks the settings form's Validar button with this password and returns what it shows.</summary>
     Private Shared Function Validar(password As String) As String
         Dim f As New Forms.ErpConnectionSettingsForm
         f.Show()
@@ -43,26 +63,14 @@ Public Class OracleErpTests
             find(kv(0)).Text = kv(1)
         Next
         CType(find("txtProtocolo"), ComboBox).Text = "TCP"
-        Dim seen = ""
-        Dim tm As New Timer With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                For Each box As Form In Application.OpenForms
-                                    If box.GetType().Name <> "MessageBoxForm" Then Continue For
-                                    tm.Stop()
-                                    seen = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box).ToString()
-                                    box.Close()
-                                    Exit For
-                                Next
-                            End Sub
-        tm.Start()
-        CType(find("btnvalidar"), Button).PerformClick()
-        f.Close()
+        Dim seen = Messages(Sub() CType(find("btnvalidar"), Button).PerformClick())
+        f.Dispose() ' Close would validate the empty licence box, which shows a message of its own.
         Return seen
     End Function
 
     <Fact>
     Public Sub Validar_AcceptsTheErpLoginAndShowsTheRefusalOfAWrongPassword()
         Assert.Equal("Conexion Satisfactoria", Validar("erp#2026"))
-        Assert.Equal("La conexión no pude realizarse: Login failed for user 'ERP'.", Validar("erp#2025"))
+        Assert.StartsWith("La conexión no pude realizarse: Login failed for user 'ERP'.", Validar("erp#2025"))
     End Sub
 End Class

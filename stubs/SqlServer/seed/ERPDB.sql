@@ -1,4 +1,4 @@
--- ERP database (ERPDB) for the Oracle client stand-in: the ERP's invoices and the bodies of its package functions.
+-- Stand-in for the Oracle ERP's database (ERPDB), served by the SQL Server stand-in: the ERP's invoices and the bodies of its package functions.
 -- Invoices are dated relative to the load day; empresa is the seeded company whose books hold the invoice.
 CREATE TABLE FACTURAS (documento nvarchar(100) NOT NULL, serie nvarchar(20), folio nvarchar(20), ORIGEN nvarchar(30), tipoComprobante nvarchar(10),
   fechaEmision datetime, fechaTimbrado datetime, rfcEmisor nvarchar(20), razonsocialEmisor nvarchar(200), rfcReceptor nvarchar(20),
