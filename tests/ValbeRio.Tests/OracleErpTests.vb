@@ -73,4 +73,17 @@ Public Class OracleErpTests
         Assert.Equal("Conexion Satisfactoria", Validar("erp#2026"))
         Assert.StartsWith("La conexión no pude realizarse: Login failed for user 'ERP'.", Validar("erp#2025"))
     End Sub
+
+    <Fact>
+    Public Sub Licencia_IsRefusedByTheLicenceService()
+        Dim f As New Forms.ErpConnectionSettingsForm
+        f.Show()
+        Dim box = f.Controls.Find("TextEditLicencia", True)(0)
+        box.Text = "ABCD-EFGH-IJKL-MNOP"
+        Dim e As New System.ComponentModel.CancelEventArgs
+        Dim seen = Messages(Sub() f.GetType().GetMethod("TextEditLicencia_Validating", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {box, e}))
+        f.Dispose()
+        Assert.Equal("La Licencia capturada no es válida, favor de verificar.", seen)
+        Assert.True(e.Cancel)
+    End Sub
 End Class

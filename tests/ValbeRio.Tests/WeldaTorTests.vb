@@ -88,11 +88,9 @@ Public Class WeldaTorTests
 
     <Fact>
     Public Sub Gla_CreatesTheModulesBooksOnASystemDatabaseWithoutThem_SecondRunChangesNothing()
-        ' A bare system database: the framework's catalogue and folios, and a count-history table missing its columns.
-        Dim bare = "server=127.0.0.1,14330;uid=ERP;pwd=erp#2026;database=ERPDB"
-        SqlHelper.ExecuteNonQuery("CREATE TABLE dbBOOKS (ID_BOOK int PRIMARY KEY, BOOK_NAME nvarchar(100), HEADER_TABLE nvarchar(128))
-            CREATE TABLE dbCONF_BLOQ (DES_BLOQ nvarchar(100), FOL_ACT int, ESTATUS char(1))
-            CREATE TABLE H_ReporteConteo (NUM_DOC int PRIMARY KEY, USUARIO nvarchar(50))
+        ' A system database without the module's books, and a count-history table missing its columns.
+        Dim bare = Db & "GUARDATA_NUEVA"
+        SqlHelper.ExecuteNonQuery("CREATE TABLE H_ReporteConteo (NUM_DOC int PRIMARY KEY, USUARIO nvarchar(50))
             INSERT INTO dbBOOKS VALUES (1, 'ReporteConteo', 'H_ReporteConteo')", bare)
         ReadSettings()
         [GLOBAL].CONFIG.SystemConnectionString = bare
@@ -100,7 +98,7 @@ Public Class WeldaTorTests
         Assert.Equal(4, chk.ExecuteAssemblyBookStructure())
         Assert.Equal({"Creado", "Creado", "Actualizado", "Creado"}, chk.ProgressTable.Rows.Cast(Of DataRow).Select(Function(r) r("Estatus").ToString()))
         ' The created connection book takes the module's rows.
-        Assert.Equal(1, New CLS_Conf_Import_SPBAL().Save(New EntityObjects.CLS_Conf_Import_SPInfo With {.Servidor = "10.0.0.1", .Origen = "CLIENTE"}))
+        Assert.Equal(1, New CLS_Conf_Import_SPBAL().Save(New EntityObjects.CLS_Conf_Import_SPInfo With {.Servidor = "127.0.0.1", .Origen = "CLIENTE"}))
         Assert.Equal(6, SqlHelper.ExecuteDatatable("SELECT * FROM H_ReporteConteo", bare).Columns.Count)
         Assert.Equal(0, New CLS_CHK_BAL().ExecuteAssemblyBookStructure())
     End Sub
