@@ -27,16 +27,16 @@ Public Class FrameworkTests
     Public Sub ConnectionInsert_TakesNextFolioAndUpdateChangesIt()
         Login("LORVAVEX", "XXXX", "GJI")
         Dim dal As New DataLayer.CLS_gConf_Import_SPDAL
-        Dim info As New CLS_Conf_Import_SPInfo With {.Servidor = "10.1.1.1", .Origen = "CLIENTE", .Puerto = "1521", .Protocolo = "TCP"}
+        Dim info As New CLS_Conf_Import_SPInfo With {.Servidor = "erp-uno", .Origen = "CLIENTE", .Puerto = "1521", .Protocolo = "TCP"}
         Dim first = dal.Insert(info)
         Dim second = dal.Insert(info)
         Assert.Equal(first + 1, second)
         Assert.Equal(second, CInt(SqlHelper.ExecuteScalar("SELECT FOL_ACT FROM dbCONF_BLOQ WHERE DES_BLOQ = 'Conf_Import_SP' AND ESTATUS = 'A'", dal.ConnectionString)))
         info.Id = second
-        info.Servidor = "10.2.2.2"
+        info.Servidor = "erp-dos"
         Assert.Equal(1, dal.Update(info))
-        Assert.Equal("10.2.2.2", dal.GetEntityObject(second).Servidor)
-        Assert.Equal("10.1.1.1", dal.GetEntityObject(first).Servidor)
+        Assert.Equal("erp-dos", dal.GetEntityObject(second).Servidor)
+        Assert.Equal("erp-uno", dal.GetEntityObject(first).Servidor)
     End Sub
 
     <Fact>
