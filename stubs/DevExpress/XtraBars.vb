@@ -178,6 +178,10 @@ Namespace DevExpress.XtraBars.Ribbon
             Height = 130
             Controls.Add(_tabs)
         End Sub
+        ' Keeps the height the designer sets when the form scales to a larger font.
+        Protected Overrides Sub ScaleControl(factor As SizeF, specified As BoundsSpecified)
+            MyBase.ScaleControl(New SizeF(factor.Width, 1), specified)
+        End Sub
         Public ReadOnly Property ExpandCollapseItem As New BarButtonItem With {.Visibility = BarItemVisibility.Never}
         Public ReadOnly Property SearchEditItem As New BarEditItem
         Public ReadOnly Property Items As New List(Of BarItem)

@@ -3,11 +3,12 @@ Imports DevExpress.XtraBars
 Imports DevExpress.XtraBars.Ribbon
 
 Namespace LORVAVEX.MINETRA.WinForms
-    ' Base of every form: ribbon on top, ClientPanel filling the middle, a status line with the form name and program message.
+    ' Base of every form: ribbon on top, ClientPanel filling the middle (scrolling when its content does not fit), a status
+    ' line with the form name and program message.
     Public Class eBookGeneralRibbonForm
         Inherits RibbonForm
         Public RibbonControl As New RibbonControl
-        Public ClientPanel As New DevExpress.XtraEditors.PanelControl With {.Dock = DockStyle.Fill, .BorderStyle = BorderStyle.None}
+        Public ClientPanel As New DevExpress.XtraEditors.PanelControl With {.Dock = DockStyle.Fill, .BorderStyle = BorderStyle.None, .AutoScroll = True}
         Public GeneralSmallImageCollection As New DevExpress.Utils.ImageCollection
         Public RepositoryItemProgressBar1 As New DevExpress.XtraEditors.Repository.RepositoryItemProgressBar
         Public GeneralAboutBarButtonItem As New BarButtonItem With {.Caption = "Acerca de", .Name = "GeneralAboutBarButtonItem"}
@@ -31,6 +32,11 @@ Namespace LORVAVEX.MINETRA.WinForms
             RibbonControl.Items.AddRange({ExpandCollapseItem, GeneralAboutBarButtonItem, GeneralHelpBarButtonItem, FormNameBarStaticItem, ProgramMessageBarStaticItem})
             ResumeLayout(False)
         End Sub
+
+        ' Mono validates every selectable child when a form closes, hidden ones too; Windows never validates a hidden box.
+        Public Overrides Function ValidateChildren() As Boolean
+            Return ValidateChildren(ValidationConstraints.Selectable Or ValidationConstraints.Visible)
+        End Function
 
         Public ReadOnly Property ExpandCollapseItem As BarButtonItem
             Get

@@ -41,7 +41,7 @@ Public Class FormsTests
     End Sub
 
     <Fact>
-    Public Sub ConnectionList_ModifyOpensTheCheckedRowInTheSettingsForm()
+    Public Sub ConnectionList_ModifyOpensTheCheckedRowInTheSettingsForm_SavingClosesItWithoutAskingForTheHiddenLicence()
         LORVAVEX.PROCNASA.GLOBAL.CONFIG = Nothing
         Assert.Equal("", New WeldaTor.BusinessLayer.CLS_Execute().Login({"LORVAVEX", "XXXX", "GLC"}, AppDomain.CurrentDomain.BaseDirectory))
         Dim f As New Forms.FenreVikConnectionListForm With {.MultiEmpresa = 0}
@@ -51,19 +51,50 @@ Public Class FormsTests
         Dim checks = CType(f.GetType().GetField("TempGridCheckMarksSelection", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), GridCheckMarksSelection)
         checks.SelectRow(row, True)
         Dim seen = ""
+        Dim boxes As New List(Of String)
         Dim tm As New Timer With {.Interval = 100}
         AddHandler tm.Tick, Sub()
+                                For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
+                                    boxes.Add(box.Text)
+                                    box.Close()
+                                Next
                                 Dim dlg = Application.OpenForms.OfType(Of Forms.ErpConnectionSettingsForm)().FirstOrDefault()
-                                If dlg Is Nothing OrElse Not dlg.Visible Then Return
-                                tm.Stop()
+                                If dlg Is Nothing OrElse Not dlg.Visible OrElse seen <> "" Then Return
                                 seen = String.Join("|", Find(Of TextBox)(dlg, "txtservidor").Text, Find(Of ComboBox)(dlg, "TipoComprobanteComboBoxEdit").Text,
                                                    Find(Of TextBox)(dlg, "TextEditFuncion").Text)
-                                dlg.DialogResult = DialogResult.Cancel
+                                dlg.BeginInvoke(Sub() ClickRibbon(dlg, "Guardar"))
                             End Sub
         tm.Start()
         ClickRibbon(f, "Modificar")
+        tm.Stop()
         Assert.Equal($"{view.GetRowCellValue(row, "SERVIDOR")}|CLIENTE|{view.GetRowCellValue(row, "FUNCION")}", seen)
+        ' "Datos Guardados" only: the licence box is hidden in single-company mode.
+        Assert.Equal({"Guardar"}, boxes)
         Assert.Equal(0, checks.SelectedCount)
+        f.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ConnectionList_ImportWithNothingCheckedWarns_AndImportWorksAfterIt()
+        LORVAVEX.PROCNASA.GLOBAL.CONFIG = Nothing
+        Assert.Equal("", New WeldaTor.BusinessLayer.CLS_Execute().Login({"LORVAVEX", "XXXX", "GLC"}, AppDomain.CurrentDomain.BaseDirectory))
+        Dim f As New Forms.FenreVikConnectionListForm With {.MultiEmpresa = 0}
+        f.Show()
+        Dim warned = False
+        Dim tm As New Timer With {.Interval = 100}
+        AddHandler tm.Tick, Sub()
+                                Dim box = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.Text = "Importar")
+                                If box Is Nothing Then Return
+                                tm.Stop()
+                                warned = True
+                                box.Close()
+                            End Sub
+        tm.Start()
+        ClickRibbon(f, "Importar")
+        Assert.True(warned)
+        CType(f.GetType().GetField("TempGridCheckMarksSelection", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), GridCheckMarksSelection).SelectRow(0, True)
+        ClickRibbon(f, "Importar")
+        Application.OpenForms.OfType(Of Forms.ImportRunForm)().Single().Close()
         f.Close()
     End Sub
 End Class

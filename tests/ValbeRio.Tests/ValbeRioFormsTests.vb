@@ -27,6 +27,10 @@ Public Class ValbeRioFormsTests
                 For Each uuid In {"E2000000-0000-4000-8000-000000000004", "E2000000-0000-4000-8000-000000000006", "E2000000-0000-4000-8000-000000000008"}
                     Assert.Single(resultados.Select($"UUID = '{uuid}'"))
                 Next
+                ' Each company and origin lists as many documents as its count column says.
+                For Each grupo In resultados.Rows.Cast(Of DataRow)().GroupBy(Function(r) $"{r("RFC_Empresa")} {r("Origen")}")
+                    Assert.Equal(CInt(grupo.First()("EncontradosRFC")), grupo.Count())
+                Next
             End Using
             Assert.Equal(1, CInt(SqlHelper.ExecuteScalar("SELECT COUNT(*) FROM H_gMaestra WHERE UUID = 'E2000000-0000-4000-8000-000000000008' AND NUM_DOC > 0", Db & "GUARDATA2")))
         Finally

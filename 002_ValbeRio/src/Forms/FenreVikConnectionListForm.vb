@@ -233,7 +233,7 @@ Public Class FenreVikConnectionListForm
         Dim List_dbConf As New List(Of CLS_Conf_Import_SPInfo)
         Dim ConfInfo As New CLS_Conf_Import_SPInfo
         ' bEnableEvents keeps a second run from starting while one is active. It is cleared here
-        ' and set back to True on the success path and in the Catch.
+        ' and set back to True on the success path, after the warning and in the Catch.
         If bEnableEvents Then
             bEnableEvents = False
             Cursor = Cursors.WaitCursor
@@ -285,6 +285,8 @@ Public Class FenreVikConnectionListForm
                 Else
                     Global.System.Windows.Forms.MessageBox.Show("Se debe seleccionar al menos una conexión para iniciar importacion", "Importar", Global.System.Windows.Forms.MessageBoxButtons.OK, Global.System.Windows.Forms.MessageBoxIcon.Warning)
                     TempGridCheckMarksSelection.ClearSelection()
+                    bEnableEvents = True
+                    Cursor = Cursors.Default
                 End If
             Catch ex As Exception
                 bEnableEvents = True

@@ -17,8 +17,9 @@ GO
 -- Package functions, called as XXERP.PKG_GUARDATA.<function>; each body reads @P_FECHAINI and @P_FECHAFIN (yyyyMMdd numbers) and @P_RFC.
 CREATE TABLE ERP_FUNCIONES (NOMBRE nvarchar(200) NOT NULL PRIMARY KEY, CUERPO nvarchar(max))
 GO
--- Import: every invoice issued in the range, dates as ISO text and total as text.
-INSERT INTO ERP_FUNCIONES VALUES ('XXERP.PKG_GUARDATA.FN_COMPROBANTES', 'SELECT documento, serie, folio, ORIGEN, tipoComprobante, CONVERT(varchar(19), fechaEmision, 126) AS fechaEmision, CONVERT(varchar(19), fechaTimbrado, 126) AS fechaTimbrado, rfcEmisor, razonsocialEmisor, rfcReceptor, razonsocialReceptor, CONVERT(varchar(20), total) AS total, empresa FROM FACTURAS WHERE CONVERT(int, CONVERT(varchar(8), fechaEmision, 112)) BETWEEN @P_FECHAINI AND @P_FECHAFIN')
+-- Import, one function per origin: the CLIENTE or PROVEEDOR invoices issued in the range, dates as ISO text and total as text.
+INSERT INTO ERP_FUNCIONES VALUES ('XXERP.PKG_GUARDATA.FN_COMPROBANTES_CLIENTE', 'SELECT documento, serie, folio, ORIGEN, tipoComprobante, CONVERT(varchar(19), fechaEmision, 126) AS fechaEmision, CONVERT(varchar(19), fechaTimbrado, 126) AS fechaTimbrado, rfcEmisor, razonsocialEmisor, rfcReceptor, razonsocialReceptor, CONVERT(varchar(20), total) AS total, empresa FROM FACTURAS WHERE CONVERT(int, CONVERT(varchar(8), fechaEmision, 112)) BETWEEN @P_FECHAINI AND @P_FECHAFIN AND ORIGEN = ''CLIENTE''')
+INSERT INTO ERP_FUNCIONES VALUES ('XXERP.PKG_GUARDATA.FN_COMPROBANTES_PROVEEDOR', 'SELECT documento, serie, folio, ORIGEN, tipoComprobante, CONVERT(varchar(19), fechaEmision, 126) AS fechaEmision, CONVERT(varchar(19), fechaTimbrado, 126) AS fechaTimbrado, rfcEmisor, razonsocialEmisor, rfcReceptor, razonsocialReceptor, CONVERT(varchar(20), total) AS total, empresa FROM FACTURAS WHERE CONVERT(int, CONVERT(varchar(8), fechaEmision, 112)) BETWEEN @P_FECHAINI AND @P_FECHAFIN AND ORIGEN = ''PROVEEDOR''')
 GO
 -- Daily count: per day of the range, the invoices issued by or to P_RFC.
 INSERT INTO ERP_FUNCIONES VALUES ('XXERP.PKG_GUARDATA.FN_CONTEO_DIARIO', 'SELECT CONVERT(varchar(8), fechaEmision, 112) AS FECHA, COUNT(*) AS CANTIDAD FROM FACTURAS WHERE (rfcEmisor = @P_RFC OR rfcReceptor = @P_RFC) AND CONVERT(int, CONVERT(varchar(8), fechaEmision, 112)) BETWEEN @P_FECHAINI AND @P_FECHAFIN GROUP BY CONVERT(varchar(8), fechaEmision, 112) ORDER BY FECHA')
