@@ -12,7 +12,7 @@ Public Class Server
     Friend ReadOnly Logins As New Dictionary(Of String, String())(StringComparer.OrdinalIgnoreCase)
     Friend ReadOnly DbFiles As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 
-    ''' <summary>Loads the seed folder beside this assembly into fresh SQLite files and listens on 127.0.0.1:port.</summary>
+    ''' <summary>Loads the seed folder beside this assembly into fresh SQLite files (a line ":r file" reads that seed file in, as sqlcmd does) and listens on 127.0.0.1:port.</summary>
     Public Shared Function Start(port As Integer) As Server
         Return Start(port, Nothing)
     End Function
@@ -34,7 +34,9 @@ Public Class Server
             s.DbFiles(db) = Path.Combine(dataDir, db & ".db")
             Using e As New Engine(s.DbFiles(db))
                 e.Run("PRAGMA journal_mode=WAL", Nothing, True)
-                For Each batch In Text.RegularExpressions.Regex.Split(File.ReadAllText(sqlFile), "^\s*GO\s*$", Text.RegularExpressions.RegexOptions.Multiline Or Text.RegularExpressions.RegexOptions.IgnoreCase)
+                Dim script = Text.RegularExpressions.Regex.Replace(File.ReadAllText(sqlFile), "^:r\s+(.+?)\s*$",
+                    Function(m) File.ReadAllText(Path.Combine(seed, m.Groups(1).Value)), Text.RegularExpressions.RegexOptions.Multiline)
+                For Each batch In Text.RegularExpressions.Regex.Split(script, "^\s*GO\s*$", Text.RegularExpressions.RegexOptions.Multiline Or Text.RegularExpressions.RegexOptions.IgnoreCase)
                     Try
                         If batch.Trim() <> "" Then e.Run(batch, Nothing)
                     Catch ex As Exception
