@@ -21,6 +21,19 @@ Public Class FormsTests
         Find(Of Button)(f.RibbonControl, caption).PerformClick()
     End Sub
 
+    ''' <summary>Logs in as GLC does and shows the single-company connection list.</summary>
+    Private Shared Function ShowList() As Forms.FenreVikConnectionListForm
+        LORVAVEX.PROCNASA.GLOBAL.CONFIG = Nothing
+        Assert.Equal("", New WeldaTor.BusinessLayer.CLS_Execute().Login({"LORVAVEX", "XXXX", "GLC"}, AppDomain.CurrentDomain.BaseDirectory))
+        Dim f As New Forms.FenreVikConnectionListForm With {.MultiEmpresa = 0}
+        f.Show()
+        Return f
+    End Function
+
+    Private Shared Function CheckMarks(f As Forms.FenreVikConnectionListForm) As GridCheckMarksSelection
+        Return CType(f.GetType().GetField("TempGridCheckMarksSelection", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), GridCheckMarksSelection)
+    End Function
+
     <Fact>
     Public Sub TestResultForm_ExcelButtonWritesTheGridRows_AceptarCloses()
         Dim t As New DataTable
@@ -42,13 +55,10 @@ Public Class FormsTests
 
     <Fact>
     Public Sub ConnectionList_ModifyOpensTheCheckedRowInTheSettingsForm_SavingClosesItWithoutAskingForTheHiddenLicence()
-        LORVAVEX.PROCNASA.GLOBAL.CONFIG = Nothing
-        Assert.Equal("", New WeldaTor.BusinessLayer.CLS_Execute().Login({"LORVAVEX", "XXXX", "GLC"}, AppDomain.CurrentDomain.BaseDirectory))
-        Dim f As New Forms.FenreVikConnectionListForm With {.MultiEmpresa = 0}
-        f.Show()
+        Dim f = ShowList()
         Dim view = CType(Find(Of DevExpress.XtraGrid.GridControl)(f, "ListaGridControl").MainView, DevExpress.XtraGrid.Views.Grid.GridView)
         Dim row = Enumerable.Range(0, view.RowCount).First(Function(i) view.GetRowCellValue(i, "ORIGEN").ToString() = "CLIENTE")
-        Dim checks = CType(f.GetType().GetField("TempGridCheckMarksSelection", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), GridCheckMarksSelection)
+        Dim checks = CheckMarks(f)
         checks.SelectRow(row, True)
         Dim seen = ""
         Dim boxes As New List(Of String)
@@ -76,10 +86,7 @@ Public Class FormsTests
 
     <Fact>
     Public Sub ConnectionList_ImportWithNothingCheckedWarns_AndImportWorksAfterIt()
-        LORVAVEX.PROCNASA.GLOBAL.CONFIG = Nothing
-        Assert.Equal("", New WeldaTor.BusinessLayer.CLS_Execute().Login({"LORVAVEX", "XXXX", "GLC"}, AppDomain.CurrentDomain.BaseDirectory))
-        Dim f As New Forms.FenreVikConnectionListForm With {.MultiEmpresa = 0}
-        f.Show()
+        Dim f = ShowList()
         Dim warned = False
         Dim tm As New Timer With {.Interval = 100}
         AddHandler tm.Tick, Sub()
@@ -92,7 +99,7 @@ Public Class FormsTests
         tm.Start()
         ClickRibbon(f, "Importar")
         Assert.True(warned)
-        CType(f.GetType().GetField("TempGridCheckMarksSelection", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), GridCheckMarksSelection).SelectRow(0, True)
+        CheckMarks(f).SelectRow(0, True)
         ClickRibbon(f, "Importar")
         Application.OpenForms.OfType(Of Forms.ImportRunForm)().Single().Close()
         f.Close()
