@@ -44,6 +44,7 @@ Public Class HistorialConteoForm
             ' waits until it closes.
             _frm.dtRes = dt
             _frm.ShowDialog()
+            _frm.Dispose()
         Catch ex As Exception
 
             MessageBox.Show(ex.Message)

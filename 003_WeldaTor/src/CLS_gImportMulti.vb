@@ -98,8 +98,10 @@ Public Class CLS_gImportMulti
 
 #Region "Constructors"
     Public Sub New(ByVal _LorvavexProcess As Process.CLS_LorvavexProcess_Info)
+        ' The caller's process is kept; GetProcess makes the default one only when it is Nothing.
         ' GetProcess must run before ConnectToServer0, which reads LorvavexProcess. SetThread must
         ' come before both, because their error path calls StopByError, which fires on _callback.
+        LorvavexProcess = _LorvavexProcess
         GetProcess()
         SetThread()
         ConnectToServer0()
@@ -212,8 +214,9 @@ Public Class CLS_gImportMulti
                         sbSharpDrop.AppendLine($"DROP TABLE {QuoteSqlName(sTempTable)}")
                         sbSharpDrop.AppendLine("END")
                         ' An empty or Nothing result means the import succeeded. Any other text is
-                        ' the error that is later shown for this origin.
-                        ErrorP = Bal_g.ImportarFenreVikGuardata(CInt(FHAINI), CInt(FHAFIN), _dbConf.Servidor, _dbConf.Protocolo, _dbConf.Puerto, _dbConf.Service_Name, _dbConf.DataBase, _dbConf.USR, _dbConf.Password, _dbConf.Origen, _dbConf.Paquete, _dbConf.Funcion, _dbConf.Procedimiento, m_MultiEmpresa, _dbConf.LicenciaM, _dbConf.Id_Proyecto, connString, sTempTable, companiaInfo.Rfc)
+                        ' an error, added to those of earlier connections of this origin, so a later
+                        ' success does not hide it; they are shown for this origin.
+                        ErrorP += Bal_g.ImportarFenreVikGuardata(CInt(FHAINI), CInt(FHAFIN), _dbConf.Servidor, _dbConf.Protocolo, _dbConf.Puerto, _dbConf.Service_Name, _dbConf.DataBase, _dbConf.USR, _dbConf.Password, _dbConf.Origen, _dbConf.Paquete, _dbConf.Funcion, _dbConf.Procedimiento, m_MultiEmpresa, _dbConf.LicenciaM, _dbConf.Id_Proyecto, connString, sTempTable, companiaInfo.Rfc)
 
                         Test.Utils.CLS_LOG_APP.WriteTxtFile($"Respuesta: {ErrorP}")
 
@@ -231,7 +234,7 @@ Public Class CLS_gImportMulti
                         sbSharpDrop.AppendLine($"IF OBJECT_ID (N'dbo.{EscapeSqlLiteral(QuoteSqlName(sTempTable))}', N'U') IS NOT NULL  BEGIN")
                         sbSharpDrop.AppendLine($"DROP TABLE {QuoteSqlName(sTempTable)}")
                         sbSharpDrop.AppendLine("END")
-                        ErrorA = Bal_g.ImportarFenreVikGuardata(CInt(FHAINI), CInt(FHAFIN), _dbConf.Servidor, _dbConf.Protocolo, _dbConf.Puerto, _dbConf.Service_Name, _dbConf.DataBase, _dbConf.USR, _dbConf.Password, _dbConf.Origen, _dbConf.Paquete, _dbConf.Funcion, _dbConf.Procedimiento, m_MultiEmpresa, _dbConf.LicenciaM, _dbConf.Id_Proyecto, connString, sTempTable, companiaInfo.Rfc)
+                        ErrorA += Bal_g.ImportarFenreVikGuardata(CInt(FHAINI), CInt(FHAFIN), _dbConf.Servidor, _dbConf.Protocolo, _dbConf.Puerto, _dbConf.Service_Name, _dbConf.DataBase, _dbConf.USR, _dbConf.Password, _dbConf.Origen, _dbConf.Paquete, _dbConf.Funcion, _dbConf.Procedimiento, m_MultiEmpresa, _dbConf.LicenciaM, _dbConf.Id_Proyecto, connString, sTempTable, companiaInfo.Rfc)
                         Test.Utils.CLS_LOG_APP.WriteTxtFile($"Respuesta: {ErrorA}")
                         If String.IsNullOrEmpty(ErrorA) Then
                             FinishImportAcreedores = True
@@ -247,7 +250,7 @@ Public Class CLS_gImportMulti
                         sbSharpDrop.AppendLine($"IF OBJECT_ID (N'dbo.{EscapeSqlLiteral(QuoteSqlName(sTempTable))}', N'U') IS NOT NULL  BEGIN")
                         sbSharpDrop.AppendLine($"DROP TABLE {QuoteSqlName(sTempTable)}")
                         sbSharpDrop.AppendLine("END")
-                        ErrorC = Bal_g.ImportarFenreVikGuardata(CInt(FHAINI), CInt(FHAFIN), _dbConf.Servidor, _dbConf.Protocolo, _dbConf.Puerto, _dbConf.Service_Name, _dbConf.DataBase, _dbConf.USR, _dbConf.Password, _dbConf.Origen, _dbConf.Paquete, _dbConf.Funcion, _dbConf.Procedimiento, m_MultiEmpresa, _dbConf.LicenciaM, _dbConf.Id_Proyecto, connString, sTempTable, companiaInfo.Rfc)
+                        ErrorC += Bal_g.ImportarFenreVikGuardata(CInt(FHAINI), CInt(FHAFIN), _dbConf.Servidor, _dbConf.Protocolo, _dbConf.Puerto, _dbConf.Service_Name, _dbConf.DataBase, _dbConf.USR, _dbConf.Password, _dbConf.Origen, _dbConf.Paquete, _dbConf.Funcion, _dbConf.Procedimiento, m_MultiEmpresa, _dbConf.LicenciaM, _dbConf.Id_Proyecto, connString, sTempTable, companiaInfo.Rfc)
                         Test.Utils.CLS_LOG_APP.WriteTxtFile($"Respuesta: {ErrorC}")
                         If String.IsNullOrEmpty(ErrorC) Then
                             FinishImportClientes = True

@@ -49,7 +49,14 @@ Public Class OracleErpTests
             Dim t = dal.GetComprobantesOracle_SP(1, Ago(5), Ago(1), "AAA010101AAA", "127.0.0.1", "TCP", Port, "ERPDB", "XXERP", "ERP", "erp#2026",
                                                  "PKG_GUARDATA", "FN_CANCELADOS", "COMPROBANTESSP", table, "Clientes", Guardata)
             Assert.Equal({"E2000000-0000-4000-8000-000000000002", "E2000000-0000-4000-8000-000000000005"}, t.Rows.Cast(Of DataRow).Select(Function(r) r("UUID").ToString()).OrderBy(Function(u) u))
+            ' A refused ERP login drops the working table from the company database it was made in, not the DAL's own, so the next run can make it.
+            For Each run In {1, 2}
+                Assert.Equal(0, dal.GetComprobantesOracle_SP(1, Ago(5), Ago(1), "BBB020202BBB", "127.0.0.1", "TCP", Port, "ERPDB", "XXERP", "ERP", "mala",
+                                                             "PKG_GUARDATA", "FN_CANCELADOS", "COMPROBANTESSP", table, "Clientes", Guardata & "2").Columns.Count)
+            Next
         Finally
+            dal.DeteleTableTemp(table)
+            dal.ConnectionString = Guardata & "2"
             dal.DeteleTableTemp(table)
         End Try
     End Sub

@@ -75,6 +75,10 @@ Public Class SqlServerTests
             Assert.Equal(GetType(Date), v2.Columns("FechaGM").DataType)
             Assert.Equal(v2.Columns("FechaGM").DataType, det.Columns("FechaGM").DataType)
             Assert.Equal(GetType(Boolean), v2.Columns("ESTATUS").DataType)
+            ' All of a day's invoices against the sum of its ERP rows: several ERP rows do not multiply the invoices.
+            Assert.Equal({Day(40) & ":3:3:True", Day(39) & ":0:0:True", Day(38) & ":4:2:False"}, Rows(CType(d.GetNewgmCant(Day(40), Day(38)), DataTable), "CantidadGM", "CANTIDADERP", "ESTATUS"))
+            ' The same count beside each ERP row of the day (two on day 40 and on day 38, none on day 39).
+            Assert.Equal(5, d.GetgmCant(Day(40), Day(38)).Rows.Count)
         Finally
             RemoveDays(d.ConnectionString)
         End Try
@@ -86,6 +90,8 @@ Public Class SqlServerTests
         Dim erp = "TEMP_CONTEOERP_PRUEBA"
         AddDays(d.ConnectionString)
         SqlHelper.ExecuteNonQuery($"CREATE TABLE [{erp}] (FECHAERP datetime, CANTIDADERP int)", d.ConnectionString)
+        ' A TempDate table in the database, as left by a batch that stopped before its end, is none of this count's.
+        SqlHelper.ExecuteNonQuery("CREATE TABLE TempDate (FechaGM datetime)", d.ConnectionString)
         Try
             For Each kv In {({Day(40), 2}), ({Day(38), 1})}
                 SqlHelper.ExecuteNonQuery($"INSERT INTO [{erp}] (FECHAERP, CANTIDADERP) VALUES (@F, @C)", New Hashtable From {{"@F", kv(0)}, {"@C", kv(1)}}, d.ConnectionString, 0)
@@ -94,6 +100,7 @@ Public Class SqlServerTests
             Assert.Equal({Day(39) & ":0:False", Day(40) & ":2:True", Day(38) & ":2:False"}, Rows(d.GetgmCant(Day(40), Day(38), erp, "Clientes", d.ConnectionString), "CantidadGM", "ESTATUS"))
         Finally
             d.DeteleTableTemp(erp)
+            d.DeteleTableTemp("TempDate")
             RemoveDays(d.ConnectionString)
         End Try
     End Sub

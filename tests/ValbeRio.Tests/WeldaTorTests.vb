@@ -64,16 +64,29 @@ Public Class WeldaTorTests
 
     <Fact>
     Public Sub Glab_WithAWrongErpPassword_AnswersFalseWithTheError()
-        Dim setPassword = Sub(p As String) SqlHelper.ExecuteNonQuery("UPDATE H_Conf_Import_SP SET Password = @P WHERE MultiEmpresa = 1", New Hashtable From {{"@P", p}}, Db & "GUARDATA", 0)
-        setPassword("equivocada")
+        Dim setPassword = Sub(p As String, company As Integer) SqlHelper.ExecuteNonQuery("UPDATE H_Conf_Import_SP SET Password = @P WHERE MultiEmpresa = 1 AND Id_Proyecto <> @C", New Hashtable From {{"@P", p}, {"@C", company}}, Db & "GUARDATA", 0)
+        setPassword("equivocada", 0)
         Try
             Dim r = Execute("LORVAVEX XXXX GLAB")
             Assert.False(r.OK)
             Assert.StartsWith("Problemas de Importacion", r.Description)
             Assert.Contains("Login failed for user 'ERP'", r.Description)
+            ' Company 1's customer import fails, company 2's, later in the run, passes: the failure still stands.
+            setPassword("erp#2026", 1)
+            r = Execute("LORVAVEX XXXX GLAB")
+            Assert.False(r.OK)
+            Assert.Contains("Login failed for user 'ERP'", r.Description)
         Finally
-            setPassword("erp#2026")
+            setPassword("erp#2026", 0)
+            RemoveImported()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ImportMulti_RunByAForm_LeavesTheImportToTheForm()
+        Dim gl As New CLS_gImportMulti(New EntityObjects.Process.CLS_LorvavexProcess_Info With {.FORM = True})
+        gl.Start()
+        Assert.Null(gl.strResult)
     End Sub
 
     <Fact>

@@ -414,9 +414,9 @@ Namespace DataLayer
                 ' 2 and three rows. An end before the start gives a negative bound, no rows, and a
                 ' result of Nothing.
                 strQuery.AppendLine(String.Format("select @NumFha = datediff(day,'{0}','{1}');", Replace(FhaInicial, "'", "''"), Replace(FhaFinal, "'", "''")))
-                ' TempDate is an ordinary table, not a # temporary table. It lives in the database
-                ' and every session can see it. The batch creates it here and drops it at the end.
-                strQuery.AppendLine("Create Table TempDate(FechaGM DateTime NOT NULL, CantidadGM Integer NOT NULL);")
+                ' #TempDate is a temporary table of this session, so calls at the same time or a batch
+                ' that stopped before its DROP do not meet another's table. The batch drops it at the end.
+                strQuery.AppendLine("Create Table #TempDate(FechaGM DateTime NOT NULL, CantidadGM Integer NOT NULL);")
                 strQuery.AppendLine("Declare @Fha_N As Date;")
                 strQuery.AppendLine(String.Format("set @Fha_N = '{0}';", Replace(FhaInicial, "'", "''")))
                 strQuery.AppendLine("DECLARE @intFlag INT;")
@@ -424,7 +424,7 @@ Namespace DataLayer
                 ' The loop runs @NumFha + 1 times and writes one row per day, with both ends
                 ' included. From the 1st to the 3rd of a month, datediff gives 2 and three rows
                 ' are written. If FhaFinal comes before FhaInicial, datediff is negative and
-                ' TempDate stays empty.
+                ' #TempDate stays empty.
                 strQuery.AppendLine("WHILE (@intFlag <= @NumFha)")
                 strQuery.AppendLine("BEGIN")
                 strQuery.AppendLine(" Declare @CantGM As Integer;")
@@ -434,7 +434,7 @@ Namespace DataLayer
                 ' a day matches that day's @Fha_N.
                 strQuery.AppendLine(String.Format("    select @CantGM = count(*) from {0} where DATEADD(dd, 0, DATEDIFF(dd, 0, FechaFacturacion)) = @Fha_N AND Origen = '{1}'", MaestraName, Replace(Origen, "'", "''")))
                 strQuery.AppendLine("    SET @intFlag = @intFlag + 1;")
-                strQuery.AppendLine("	Insert into TempDate(FechaGM, CantidadGM) Values(@Fha_N, @CantGM);")
+                strQuery.AppendLine("	Insert into #TempDate(FechaGM, CantidadGM) Values(@Fha_N, @CantGM);")
                 strQuery.AppendLine("    set @Fha_N = (select DATEADD(DAY, 1, @Fha_N) As DateAdd);")
                 strQuery.AppendLine("END")
                 ' ESTATUS is 1 only when the day's store count equals CANTIDADERP. A day with no
@@ -442,7 +442,7 @@ Namespace DataLayer
                 ' FECHAERP, so they sort first.
                 ' ESTATUS is 1 only when both counts are present and equal. A day with no ERP row has
                 ' CANTIDADERP NULL and gets 0.
-                strQuery.AppendLine("SELECT *, CONVERT(BIT, CASE WHEN TMP.CANTIDADGM = TMPERP.CANTIDADERP THEN 1 ELSE 0 END) AS ESTATUS FROM TempDate TMP ")
+                strQuery.AppendLine("SELECT *, CONVERT(BIT, CASE WHEN TMP.CANTIDADGM = TMPERP.CANTIDADERP THEN 1 ELSE 0 END) AS ESTATUS FROM #TempDate TMP ")
                 ' TablaActiva must have FECHAERP and CANTIDADERP columns. Its name is bracketed by
                 ' QuoteIdentifier.
                 strQuery.AppendLine(String.Format("LEFT OUTER JOIN {0} TMPERP", QuoteIdentifier(TablaActiva)))
@@ -450,7 +450,7 @@ Namespace DataLayer
                 ' Days with no ERP row have a NULL FECHAERP. SQL Server sorts NULLs first in ascending
                 ' order.
                 strQuery.AppendLine("ORDER BY TMPERP.FECHAERP ASC;")
-                strQuery.AppendLine("DROP TABLE TempDate;")
+                strQuery.AppendLine("DROP TABLE #TempDate;")
 
                 Dim dtEntity As DataTable = SqlHelper.ExecuteDatatable(strQuery.ToString(), ConnString)
                 If Not dtEntity Is Nothing Then
@@ -482,7 +482,7 @@ Namespace DataLayer
                 strQuery.AppendLine("Declare @NumFha as Integer;")
                 strQuery.AppendLine("set @NumFha = 0;")
                 strQuery.AppendLine(String.Format("select @NumFha = datediff(day,'{0}','{1}');", Replace(FhaInicial, "'", "''"), Replace(FhaFinal, "'", "''")))
-                strQuery.AppendLine("Create Table TempDate(FechaGM DateTime NOT NULL, CantidadGM Integer NOT NULL);")
+                strQuery.AppendLine("Create Table #TempDate(FechaGM DateTime NOT NULL, CantidadGM Integer NOT NULL);")
                 strQuery.AppendLine("Declare @Fha_N As Date;")
                 strQuery.AppendLine(String.Format("set @Fha_N = '{0}';", Replace(FhaInicial, "'", "''")))
                 strQuery.AppendLine("DECLARE @intFlag INT;")
@@ -492,14 +492,14 @@ Namespace DataLayer
                 strQuery.AppendLine(" Declare @CantGM As Integer;")
                 strQuery.AppendLine(String.Format("    select @CantGM = count(*) from {0} where DATEADD(dd, 0, DATEDIFF(dd, 0, FechaFacturacion)) = @Fha_N", MaestraName))
                 strQuery.AppendLine("    SET @intFlag = @intFlag + 1;")
-                strQuery.AppendLine("	Insert into TempDate(FechaGM, CantidadGM) Values(@Fha_N, @CantGM);")
+                strQuery.AppendLine("	Insert into #TempDate(FechaGM, CantidadGM) Values(@Fha_N, @CantGM);")
                 strQuery.AppendLine("    set @Fha_N = (select DATEADD(DAY, 1, @Fha_N) As DateAdd);")
                 strQuery.AppendLine("END")
-                strQuery.AppendLine("SELECT *, CONVERT(BIT, CASE WHEN TMP.CANTIDADGM = TMPERP.CANTIDADERP THEN 1 ELSE 0 END) AS ESTATUS FROM TempDate TMP ")
+                strQuery.AppendLine("SELECT *, CONVERT(BIT, CASE WHEN TMP.CANTIDADGM = TMPERP.CANTIDAD THEN 1 ELSE 0 END) AS ESTATUS FROM #TempDate TMP ")
                 strQuery.AppendLine(String.Format("LEFT OUTER JOIN {0} TMPERP", TableERP))
-                strQuery.AppendLine("On DATEADD(dd, 0, DATEDIFF(dd, 0, TMP.FechaGM)) = DateAdd(dd, 0, DateDiff(dd, 0, TMPERP.FECHAERP))")
-                strQuery.AppendLine("ORDER BY TMPERP.FECHAERP ASC;")
-                strQuery.AppendLine("DROP TABLE TempDate;")
+                strQuery.AppendLine("On DATEADD(dd, 0, DATEDIFF(dd, 0, TMP.FechaGM)) = DateAdd(dd, 0, DateDiff(dd, 0, TMPERP.FECHA))")
+                strQuery.AppendLine("ORDER BY TMPERP.FECHA ASC;")
+                strQuery.AppendLine("DROP TABLE #TempDate;")
 
                 Dim dtEntity As DataTable = SqlHelper.ExecuteDatatable(strQuery.ToString(), ConnectionString)
                 If Not dtEntity Is Nothing Then
@@ -527,20 +527,19 @@ Namespace DataLayer
                 Dim TableERP As String = BMA.GetHeaderTableName("COMPROBANTE_DIARIO")
                 Dim strQuery As New StringBuilder
 
-                ' A TempDate left behind by an earlier run is dropped first, so the CREATE TABLE
+                ' A #TempDate left behind by an earlier run is dropped first, so the CREATE TABLE
                 ' below does not fail on a name that is taken.
-                ' Drops a TempDate table left by an earlier batch that stopped before its final DROP,
-                ' so the CREATE below does not fail on an existing name. TempDate is an ordinary table
-                ' in dbo, shared by every caller on the database.
-                strQuery.AppendLine("IF OBJECT_ID (N'dbo.TempDate', N'U') IS NOT NULL  BEGIN")
-                strQuery.AppendLine("	DROP TABLE TempDate;")
+                ' Drops a #TempDate left in this session by an earlier batch that stopped before its
+                ' final DROP, so the CREATE below does not fail on an existing name.
+                strQuery.AppendLine("IF OBJECT_ID (N'tempdb..#TempDate', N'U') IS NOT NULL  BEGIN")
+                strQuery.AppendLine("	DROP TABLE #TempDate;")
                 strQuery.AppendLine("END")
 
                 strQuery.AppendLine("Declare @NumFha as Integer;")
                 strQuery.AppendLine("set @NumFha = 0;")
                 strQuery.AppendLine(String.Format("select @NumFha = datediff(day,'{0}','{1}');", Replace(FhaInicial, "'", "''"), Replace(FhaFinal, "'", "''")))
 
-                strQuery.AppendLine("Create Table TempDate(FechaGM DateTime NOT NULL, CantidadGM Integer NOT NULL);")
+                strQuery.AppendLine("Create Table #TempDate(FechaGM DateTime NOT NULL, CantidadGM Integer NOT NULL);")
 
                 strQuery.AppendLine("Declare @Fha_N As Date;")
                 strQuery.AppendLine(String.Format("set @Fha_N = '{0}';", Replace(FhaInicial, "'", "''")))
@@ -552,7 +551,7 @@ Namespace DataLayer
                 strQuery.AppendLine(" Declare @CantGM As Integer;")
                 strQuery.AppendLine(String.Format("    select @CantGM = count(*) from {0} where DATEADD(dd, 0, DATEDIFF(dd, 0, FechaFacturacion)) = @Fha_N", MaestraName))
                 strQuery.AppendLine("    SET @intFlag = @intFlag + 1;")
-                strQuery.AppendLine("	  Insert into TempDate(FechaGM, CantidadGM) Values(@Fha_N, @CantGM);")
+                strQuery.AppendLine("	  Insert into #TempDate(FechaGM, CantidadGM) Values(@Fha_N, @CantGM);")
                 strQuery.AppendLine("    set @Fha_N = (select DATEADD(DAY, 1, @Fha_N) As DateAdd);")
                 strQuery.AppendLine("END")
 
@@ -560,12 +559,14 @@ Namespace DataLayer
                 ' CANTIDADERP 0, so its ESTATUS is 1 only when the store count is also 0.
                 ' ISNULL turns a missing ERP match into 0. A day with no archive invoices and no ERP
                 ' row therefore compares 0 = 0 and gets ESTATUS 1.
-                strQuery.AppendLine("SELECT ISNULL(TMP.FechaGM, NULL) AS [FechaGM], SUM(ISNULL(TMP.CantidadGM, 0)) AS [CantidadGM], SUM(ISNULL(TMPERP.CANTIDAD, 0)) AS [CANTIDADERP], CONVERT(BIT, CASE WHEN SUM(ISNULL(TMP.CANTIDADGM, 0)) = SUM(ISNULL(TMPERP.CANTIDAD, 0)) THEN 1 ELSE 0 END) AS ESTATUS FROM TempDate TMP")
+                ' The day's store count is one #TempDate row that the join repeats once per ERP row, so
+                ' it is taken once (MAX) while the ERP rows are summed.
+                strQuery.AppendLine("SELECT ISNULL(TMP.FechaGM, NULL) AS [FechaGM], MAX(ISNULL(TMP.CantidadGM, 0)) AS [CantidadGM], SUM(ISNULL(TMPERP.CANTIDAD, 0)) AS [CANTIDADERP], CONVERT(BIT, CASE WHEN MAX(ISNULL(TMP.CANTIDADGM, 0)) = SUM(ISNULL(TMPERP.CANTIDAD, 0)) THEN 1 ELSE 0 END) AS ESTATUS FROM #TempDate TMP")
                 strQuery.AppendLine(String.Format("LEFT OUTER JOIN {0} TMPERP", TableERP))
                 strQuery.AppendLine("On DATEADD(dd, 0, DATEDIFF(dd, 0, TMP.FECHAGM)) = DateAdd(dd, 0, DateDiff(dd, 0, TMPERP.FECHA))")
                 strQuery.AppendLine("GROUP BY TMP.FechaGM")
                 strQuery.AppendLine("ORDER BY TMP.FechaGM ASC;")
-                strQuery.AppendLine("DROP TABLE TempDate;")
+                strQuery.AppendLine("DROP TABLE #TempDate;")
 
                 Dim dtEntity As DataTable = SqlHelper.ExecuteDatatable(strQuery.ToString(), ConnectionString)
                 If Not dtEntity Is Nothing Then
@@ -594,15 +595,15 @@ Namespace DataLayer
                 Dim TableERP As String = BMA.GetHeaderTableName("COMPROBANTE_DIARIO")
                 Dim strQuery As New StringBuilder
 
-                strQuery.AppendLine("IF OBJECT_ID (N'dbo.TempDate', N'U') IS NOT NULL  BEGIN")
-                strQuery.AppendLine("	DROP TABLE TempDate;")
+                strQuery.AppendLine("IF OBJECT_ID (N'tempdb..#TempDate', N'U') IS NOT NULL  BEGIN")
+                strQuery.AppendLine("	DROP TABLE #TempDate;")
                 strQuery.AppendLine("END")
 
                 strQuery.AppendLine("Declare @NumFha as Integer;")
                 strQuery.AppendLine("set @NumFha = 0;")
                 strQuery.AppendLine(String.Format("select @NumFha = datediff(day,'{0}','{1}');", Replace(FhaInicial, "'", "''"), Replace(FhaFinal, "'", "''")))
 
-                strQuery.AppendLine("Create Table TempDate(FechaGM DateTime NOT NULL, CantidadGM Integer NOT NULL, CANTIDADERP Integer NOT NULL, ESTATUS BIT NOT NULL);")
+                strQuery.AppendLine("Create Table #TempDate(FechaGM DateTime NOT NULL, CantidadGM Integer NOT NULL, CANTIDADERP Integer NOT NULL, ESTATUS BIT NOT NULL);")
 
                 strQuery.AppendLine("Declare @Fha_N As Date;")
                 strQuery.AppendLine(String.Format("set @Fha_N = '{0}';", Replace(FhaInicial, "'", "''")))
@@ -633,13 +634,13 @@ Namespace DataLayer
                 strQuery.AppendLine("    IF @CONTGM = @CONTERP BEGIN")
                 strQuery.AppendLine("      SET @ESTATUS = 1")
                 strQuery.AppendLine("    END")
-                strQuery.AppendLine("	  INSERT INTO TempDate(FechaGM, CantidadGM, CANTIDADERP, ESTATUS) VALUES(@Fha_N, @CONTGM, @CONTERP, @ESTATUS);")
+                strQuery.AppendLine("	  INSERT INTO #TempDate(FechaGM, CantidadGM, CANTIDADERP, ESTATUS) VALUES(@Fha_N, @CONTGM, @CONTERP, @ESTATUS);")
                 strQuery.AppendLine("    SET @intFlag = @intFlag + 1;")
                 strQuery.AppendLine("    set @Fha_N = (select DATEADD(DAY, 1, @Fha_N) As DateAdd);")
                 strQuery.AppendLine("END")
 
-                strQuery.AppendLine("SELECT * FROM TempDate;")
-                strQuery.AppendLine("DROP TABLE TempDate;")
+                strQuery.AppendLine("SELECT * FROM #TempDate;")
+                strQuery.AppendLine("DROP TABLE #TempDate;")
 
                 Dim dtEntity As DataTable = SqlHelper.ExecuteDatatable(strQuery.ToString(), ConnectionString)
                 If Not dtEntity Is Nothing Then
@@ -670,15 +671,15 @@ Namespace DataLayer
                 Dim TableERP As String = BMA.GetHeaderTableName("COMPROBANTE_DIARIO")
                 Dim strQuery As New StringBuilder
 
-                strQuery.AppendLine("IF OBJECT_ID (N'dbo.TempDate', N'U') IS NOT NULL  BEGIN")
-                strQuery.AppendLine("	DROP TABLE TempDate;")
+                strQuery.AppendLine("IF OBJECT_ID (N'tempdb..#TempDate', N'U') IS NOT NULL  BEGIN")
+                strQuery.AppendLine("	DROP TABLE #TempDate;")
                 strQuery.AppendLine("END")
 
                 strQuery.AppendLine("Declare @NumFha as Integer;")
                 strQuery.AppendLine("set @NumFha = 0;")
                 strQuery.AppendLine(String.Format("select @NumFha = datediff(day,'{0}','{1}');", Replace(FhaInicial, "'", "''"), Replace(FhaFinal, "'", "''")))
 
-                strQuery.AppendLine("CREATE TABLE TempDate(FechaGM DateTime NOT NULL, CantidadGMC INTEGER NOT NULL, CantidadGMP INTEGER NOT NULL, CCantidadERP INTEGER NOT NULL, PCantidadERP INTEGER NOT NULL);")
+                strQuery.AppendLine("CREATE TABLE #TempDate(FechaGM DateTime NOT NULL, CantidadGMC INTEGER NOT NULL, CantidadGMP INTEGER NOT NULL, CCantidadERP INTEGER NOT NULL, PCantidadERP INTEGER NOT NULL);")
 
                 strQuery.AppendLine("Declare @Fha_N As Date;")
                 strQuery.AppendLine(String.Format("set @Fha_N = '{0}';", Replace(FhaInicial, "'", "''")))
@@ -701,13 +702,13 @@ Namespace DataLayer
                 strQuery.AppendLine(String.Format("    SELECT @CONTGMP = count(*) FROM {0} WHERE DATEADD(dd, 0, DATEDIFF(dd, 0, fechafacturacion)) = @Fha_N and Origen = 'Proveedores' AND NUM_DOC > 0;", MaestraName))
                 strQuery.AppendLine(String.Format("    SELECT @CONTERPC = ISNULL(SUM(CANTIDAD), 0) FROM {0} WHERE DATEADD(dd, 0, DATEDIFF(dd, 0, fecha)) = @Fha_N and ORIGEN = 'Clientes' And NUM_DOC > 0;", TableERP))
                 strQuery.AppendLine(String.Format("    SELECT @CONTERPP = ISNULL(SUM(CANTIDAD), 0) FROM {0} WHERE DATEADD(dd, 0, DATEDIFF(dd, 0, fecha)) = @Fha_N and (ORIGEN = 'Proveedores' OR ORIGEN = 'Acreedores') And NUM_DOC > 0;", TableERP))
-                strQuery.AppendLine("	   INSERT INTO TempDate(FechaGM, CantidadGMC, CantidadGMP, CCantidadERP, PCantidadERP) VALUES(@Fha_N, @CONTGMC, @CONTGMP, @CONTERPC, @CONTERPP);")
+                strQuery.AppendLine("	   INSERT INTO #TempDate(FechaGM, CantidadGMC, CantidadGMP, CCantidadERP, PCantidadERP) VALUES(@Fha_N, @CONTGMC, @CONTGMP, @CONTERPC, @CONTERPP);")
                 strQuery.AppendLine("     SET @intFlag = @intFlag + 1;")
                 strQuery.AppendLine("     set @Fha_N = (select DATEADD(DAY, 1, @Fha_N) As DateAdd);")
                 strQuery.AppendLine("END")
 
-                strQuery.AppendLine("SELECT * FROM TempDate;")
-                strQuery.AppendLine("DROP TABLE TempDate;")
+                strQuery.AppendLine("SELECT * FROM #TempDate;")
+                strQuery.AppendLine("DROP TABLE #TempDate;")
 
                 Dim dtEntity As DataTable = SqlHelper.ExecuteDatatable(strQuery.ToString(), ConnectionString)
                 If Not dtEntity Is Nothing Then
@@ -914,7 +915,7 @@ Namespace DataLayer
                                     ' On failure the inserted UUIDs are rolled back and the working
                                     ' table is dropped.
                                     tx.Rollback()
-                                    DeteleTableTemp(TablaActiva)
+                                    DeteleTableTemp(TablaActiva, NewConnString)
                                     CnOracle.Close()
                                     cn.Close()
                                 End Try
@@ -952,23 +953,28 @@ Namespace DataLayer
                     ' rows, which returns Nothing.
                     CnOracle.Close()
                     If OptionPackage = 1 Then
-                        DeteleTableTemp(TablaActiva)
+                        DeteleTableTemp(TablaActiva, NewConnString)
                     End If
                     Return NewDtDIOT
+                Finally
+                    CnOracle.Close()
                 End Try
             Catch ex As Exception
                 If OptionPackage = 1 Then
-                    DeteleTableTemp(TablaActiva)
+                    DeteleTableTemp(TablaActiva, NewConnString)
                 End If
                 Return NewDtDIOT
+            Finally
+                cn.Close()
             End Try
         End Function
 
         ''' <summary>
-        ''' This drops TablaActiva from the database of ConnectionString when the table exists, and
-        ''' does nothing when it does not. Any error is swallowed and 0 is returned.
+        ''' This drops TablaActiva from the database of ConnString (ConnectionString when none is
+        ''' given) when the table exists, and does nothing when it does not. Any error is swallowed
+        ''' and 0 is returned.
         ''' </summary>
-        Public Function DeteleTableTemp(ByVal TablaActiva As String) As Integer
+        Public Function DeteleTableTemp(ByVal TablaActiva As String, Optional ByVal ConnString As String = Nothing) As Integer
             Try
                 Dim strQuery As New StringBuilder
                 ' Here the bracketed name sits inside an N'...' literal, so its single quotes are
@@ -979,7 +985,7 @@ Namespace DataLayer
                 strQuery.AppendLine(String.Format("If OBJECT_ID (N'dbo.{0}', N'U') IS NOT NULL  BEGIN", Replace(QuoteIdentifier(TablaActiva), "'", "''")))
                 strQuery.AppendLine(String.Format("DROP TABLE {0}", QuoteIdentifier(TablaActiva)))
                 strQuery.AppendLine("END")
-                Dim Rows As Integer = CInt(SqlHelper.ExecuteScalar(strQuery.ToString(), ConnectionString))
+                Dim Rows As Integer = CInt(SqlHelper.ExecuteScalar(strQuery.ToString(), If(ConnString, ConnectionString)))
                 Return Rows
             Catch ex As Exception
                 Return 0
@@ -1044,6 +1050,8 @@ Namespace DataLayer
                     MessageBox.Show(ex.Message.ToString())
                     DeteleTableTemp(TablaActiva)
                     Return NewDtDIOT
+                Finally
+                    CnOracle.Close()
                 End Try
             Catch ex As Exception
                 MessageBox.Show(ex.Message.ToString())

@@ -36,6 +36,8 @@ Public Class CLS_gMaestraDAL : Inherits LORVAVEX.MINETRA.Satelites.Guardata.Core
         Dim SBErrores As New System.Text.StringBuilder
         Dim total As Integer = 0
         Dim TablaActivaSql As String = QuoteName(TablaActiva)
+        Dim cnLorvavex As SqlConnection = Nothing
+        Dim cn As OracleConnection = Nothing
         Try
             '       Elimino el Temporal para que lo vuelva a crear
             SBErrores.AppendLine($"IF OBJECT_ID (N'dbo.{TablaActivaSql.Replace("'", "''")}', N'U') IS NOT NULL  BEGIN")
@@ -56,7 +58,7 @@ Public Class CLS_gMaestraDAL : Inherits LORVAVEX.MINETRA.Satelites.Guardata.Core
             SqlHelper.ExecuteNonQuery(sbBegin.ToString(), Me.ConnectionString)
 
             'establecemos conexion con nuestra base de datos de cliente
-            Dim cnLorvavex As New SqlConnection(Me.ConnectionString)
+            cnLorvavex = New SqlConnection(Me.ConnectionString)
             cnLorvavex.Open()
 
             'Utilizaremos un sqlDataAdapter para poder insertar en nuestra base de datos de nuestro cliente
@@ -79,7 +81,7 @@ Public Class CLS_gMaestraDAL : Inherits LORVAVEX.MINETRA.Satelites.Guardata.Core
                                                     m_Service_Name,
                                                     m_usuario,
                                                     m_password)
-            Dim cn As New OracleConnection(constring)
+            cn = New OracleConnection(constring)
             Try
                 cn.Open()
             Catch ex As Exception
@@ -244,6 +246,8 @@ Public Class CLS_gMaestraDAL : Inherits LORVAVEX.MINETRA.Satelites.Guardata.Core
 
             Return ""
         Catch ex As Exception
+            If cn IsNot Nothing Then cn.Close()
+            If cnLorvavex IsNot Nothing Then cnLorvavex.Close()
             SqlHelper.ExecuteNonQuery(SBErrores.ToString(), Me.ConnectionString)
             Return ex.Message
         End Try

@@ -20,10 +20,10 @@ Namespace Classes
                 Select Case OptionKeys.Trim.ToUpper
                     Case "GLA"
                         'Verificación de estructura y existencia de tablas necesarias para el funcionamiento del esquema.
-                        ExecuteGuardataCHK()
-                        ' This shows whenever the check returns without throwing, including when
-                        ' the user answered No to the confirmation.
-                        MessageBox.Show("El CHK se ejecutó correctamente.")
+                        ' This shows only when the user confirmed and the check ran without throwing.
+                        If ExecuteGuardataCHK() Then
+                            MessageBox.Show("El CHK se ejecutó correctamente.")
+                        End If
 
                     Case "GLB"
                         PerformImport()
@@ -113,6 +113,7 @@ Namespace Classes
                     If C.ExecuteAssemblyBookStructure() > 0 Then
                         MessageBox.Show("Proceso terminado.", "Información", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
+                    ExecuteGuardataCHK = True
                 End If
 
             Catch ex As Exception

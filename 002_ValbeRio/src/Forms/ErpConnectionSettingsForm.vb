@@ -195,20 +195,20 @@ Public Class ErpConnectionSettingsForm
             Dim oCLS_LetraBAL As New WeldaTor.BusinessLayer.CLS_Conf_Import_SPBAL
 
             ' Database, service name and user are stored in upper case. The connection test
-            ' uppercases service name and user the same way, so a tested connection matches what
-            ' is saved.
+            ' trims the values and uppercases service name and user the same way, so a tested
+            ' connection matches what is saved.
             ObjCLS_Conf.DataBase = DBComboBoxEdit.EditValue.ToString().ToUpper
             ObjCLS_Conf.Funcion = TextEditFuncion.EditValue
             ObjCLS_Conf.Id = IDConexion
             ObjCLS_Conf.Origen = TipoComprobanteComboBoxEdit.EditValue
             ObjCLS_Conf.Paquete = TextEditPaquete.EditValue
-            ObjCLS_Conf.Password = txtpassword.EditValue
+            ObjCLS_Conf.Password = Trim(txtpassword.EditValue)
             ObjCLS_Conf.Procedimiento = TextEditSP.EditValue
             ObjCLS_Conf.Protocolo = txtProtocolo.EditValue
-            ObjCLS_Conf.Puerto = txtPuerto.EditValue
-            ObjCLS_Conf.Service_Name = txtNombreServicio.EditValue.ToString().ToUpper
-            ObjCLS_Conf.Servidor = txtservidor.EditValue
-            ObjCLS_Conf.USR = txtUsuario.EditValue.ToString().ToUpper
+            ObjCLS_Conf.Puerto = Trim(txtPuerto.EditValue)
+            ObjCLS_Conf.Service_Name = txtNombreServicio.EditValue.ToString().Trim.ToUpper
+            ObjCLS_Conf.Servidor = Trim(txtservidor.EditValue)
+            ObjCLS_Conf.USR = txtUsuario.EditValue.ToString().Trim.ToUpper
             ObjCLS_Conf.TablaCancelaciones = ""
             ' The stored multi-company flag comes from the read-only checkbox, not from
             ' m_MultiEmpresa.
@@ -242,7 +242,8 @@ Public Class ErpConnectionSettingsForm
                     ObjCLS_Conf.ProcedimientoCSP = ""
                 End If
             End If
-            ' The confirmation and close happen only after Save returns without an exception.
+            ' The confirmation and close happen only after Save returns without an exception; an
+            ' exception is shown and the form stays open.
             oCLS_LetraBAL.Save(ObjCLS_Conf)
 
             Dim oMsg As MessageBoxButtons
@@ -251,7 +252,7 @@ Public Class ErpConnectionSettingsForm
             Me.Close()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Guardar", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     ''' <summary>

@@ -291,6 +291,7 @@ Public Class FenreVikConnectionListForm
             Catch ex As Exception
                 bEnableEvents = True
                 Cursor = Cursors.Default
+                Global.System.Windows.Forms.MessageBox.Show(ex.Message)
             End Try
         End If
     End Sub
@@ -428,9 +429,9 @@ Public Class FenreVikConnectionListForm
                 'Valida la selección
                 If TempGridCheckMarksSelection.SelectedCount >= 1 Then
 
-                    ' The box has only an OK button. Its result is stored as Integer, and 1 is
+                    ' The box has OK and Cancel buttons. Its result is stored as Integer, and 1 is
                     ' DialogResult.OK.
-                    Question = MessageBox.Show(String.Format("¿Desea iniciar el proceso con {0} ?", If(TempGridCheckMarksSelection.SelectedCount > 1, "las conexiones seleccionadas", "la conexión seleccionada")))
+                    Question = MessageBox.Show(String.Format("¿Desea iniciar el proceso con {0} ?", If(TempGridCheckMarksSelection.SelectedCount > 1, "las conexiones seleccionadas", "la conexión seleccionada")), "Pregunta", MessageBoxButtons.OKCancel, MessageBoxIcon.Question)
 
                     If Question = 1 Then
 
@@ -554,8 +555,8 @@ Public Class FenreVikConnectionListForm
 
     ''' <summary>
     ''' Test run against the cancelled-voucher package for one CLIENTE connection, using the _TEST
-    ''' query. The button becomes reachable once Ctrl+Shift+L shows it. A non-CLIENTE row raises an
-    ''' exception that carries the message text.
+    ''' query. The button becomes reachable once Ctrl+Shift+L shows it. A non-CLIENTE row is refused
+    ''' with a warning.
     ''' </summary>
     Private Sub BarButtonItem1_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles EstatusBarButtonItem.ItemClick
         Dim List_dbConf As New List(Of CLS_Conf_Import_SPInfo)
@@ -594,7 +595,8 @@ Public Class FenreVikConnectionListForm
                     ConfInfo.FuncionDSP = TempGridCheckMarksSelection.GetSelectedRow(i)("FuncionDSP")
                     ConfInfo.ProcedimientoDSP = TempGridCheckMarksSelection.GetSelectedRow(i)("ProcedimientoDSP")
                 Else
-                    Throw New Exception("La conexión no es de origen CLIENTE, no puede hacerce la prueba con esta conexión.")
+                    MessageBox.Show("La conexión no es de origen CLIENTE, no puede hacerce la prueba con esta conexión.", "Actualizar estatus cancelados", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Exit Sub
                 End If
 
                 List_dbConf.Add(ConfInfo)
@@ -618,6 +620,7 @@ Public Class FenreVikConnectionListForm
             End If
 
             ' Test 1 routes EjecutaConsulta to GetComprobantesOracle_SP_TEST.
+            Splash = New CTRL_LoadingSplash(Me, CTRL_LoadingSplash.eLoadingType.Spinner, DevExpress.Utils.HorzAlignment.Default)
             Dim dtConsulta As DataTable = ObtenRespuesta(FhaIni, FhaFin, OptionPackage.ComprobantesCancelados, OptionSource.FuncionOracle, List_dbConf, 1)
 
             Splash.Hide()
@@ -699,6 +702,7 @@ Public Class FenreVikConnectionListForm
                 Exit Sub
             End If
 
+            Splash = New CTRL_LoadingSplash(Me, CTRL_LoadingSplash.eLoadingType.Spinner, DevExpress.Utils.HorzAlignment.Default)
             Dim dtConsulta As DataTable = ObtenRespuesta(FhaIni, FhaFin, OptionPackage.ComprobantesDia, OptionSource.FuncionOracle, List_dbConf, 1)
 
             Splash.Hide()
@@ -714,8 +718,8 @@ Public Class FenreVikConnectionListForm
 
     ''' <summary>
     ''' Reads the connection list filtered by the MultiEmpresa value. Returns Nothing when there are
-    ''' no rows, and also when reading fails, because the function's return value is still unset
-    ''' when the Catch exits.
+    ''' no rows, and also when reading fails, after the error is shown, because the function's
+    ''' return value is still unset when the Catch exits.
     ''' </summary>
     Private Function LoadConf_FenreVik() As DataTable
         Dim BLL As New CLS_Conf_Import_SPBAL
@@ -729,7 +733,7 @@ Public Class FenreVikConnectionListForm
                 LoadConf_FenreVik = Nothing
             End If
         Catch ex As Exception
-
+            Global.System.Windows.Forms.MessageBox.Show(ex.Message)
         End Try
     End Function
 
@@ -786,7 +790,8 @@ Public Class FenreVikConnectionListForm
     ''' <summary>
     ''' Runs the query for each connection and returns the table of the last one processed; earlier
     ''' tables are overwritten. An empty list returns an empty table, not Nothing. A declined
-    ''' confirmation for the last connection returns Nothing.
+    ''' confirmation for the last connection returns Nothing. An error is shown and the table held
+    ''' at that moment is returned.
     ''' </summary>
     Public Function ObtenRespuesta(ByVal FhaIni As String, ByVal FhaFin As String, OptionPackage As Integer, OptionSource As Integer, List_dbConf As List(Of CLS_Conf_Import_SPInfo), Optional Test As Integer = 0) As DataTable
         Dim DtQuery As New DataTable
@@ -873,6 +878,7 @@ Public Class FenreVikConnectionListForm
             Return DtQuery
 
         Catch ex As Exception
+            Global.System.Windows.Forms.MessageBox.Show(ex.Message)
             Return DtQuery
         End Try
     End Function
@@ -882,7 +888,7 @@ Public Class FenreVikConnectionListForm
     ''' CallBack_GralCallBack. AceptaFiltros is cleared at the start and is set only by the
     ''' CONTINUEPROCESS handler, so the query runs only if the user has confirmed by the time it is
     ''' checked. HIDELOADING and FINISHED fire once per connection, so the finish message appears
-    ''' for each one. Exceptions end the loop without a message.
+    ''' for each one. An exception ends the loop and is shown through the ERROR step.
     ''' </summary>
     Public Sub ObtenRespuestaCallBack(ByVal FhaIni As String, ByVal FhaFin As String, OptionPackage As Integer, OptionSource As Integer, List_dbConf As List(Of CLS_Conf_Import_SPInfo), Optional Test As Integer = 0)
         Dim DtQuery As New DataTable
@@ -915,6 +921,7 @@ Public Class FenreVikConnectionListForm
                     Dim infoCom As New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo
 
                     Dim nRFC As String = String.Empty
+                    dresRFC = String.Empty
                     CallBack.FireEvent(New CLS_BackgroundResponseInfo With {
                                        .StepCustom = "SETPROGRAMMESSAGE",
                                        .StrValue = "Obteniendo RFC..."})
@@ -930,6 +937,9 @@ Public Class FenreVikConnectionListForm
                     Catch ex As Exception
                         CallBack.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "PROMPTRFC"})
                     End Try
+                    ' The RFC typed at the prompt is used for the query, and the one read is shown in
+                    ' the confirmation.
+                    If String.IsNullOrEmpty(nRFC) Then nRFC = dresRFC Else dresRFC = nRFC
 
                     If List_dbConf.Count >= 1 And Not AceptaFiltros Then
                         ' Both dates travel as one comma-joined string and are split on the comma
@@ -956,7 +966,7 @@ Public Class FenreVikConnectionListForm
                 Next
             End If
         Catch ex As Exception
-
+            CallBack.FireEvent(New CLS_BackgroundResponseInfo With {.StepCustom = "ERROR", .StrValue = ex.Message})
         End Try
     End Sub
 
@@ -972,9 +982,8 @@ Public Class FenreVikConnectionListForm
 
                 Case "PROMPTRFC"
 
-                    ' The prompt is given dresRFC, which is also the value shown in the
-                    ' CONTINUEPROCESS confirmation, rather than the RFC read in
-                    ' ObtenRespuestaCallBack.
+                    ' The RFC typed here goes to dresRFC, which ObtenRespuestaCallBack then queries
+                    ' with and the CONTINUEPROCESS confirmation shows.
                     CLS_Prompt.Show("Parámetros", "RFC", dresRFC)
 
                 Case "CONTINUEPROCESS"
@@ -1079,11 +1088,8 @@ Public Class FenreVikConnectionListForm
 
             If Not String.IsNullOrEmpty(strFuncion) Then
                 Application.DoEvents()
-                ' The name is TEMP_COMPROBANTESSP plus login, hour and minute with no padding, so
-                ' login USR1 at 9:05 gives TEMP_COMPROBANTESSPUSR195. Because of that, 1:15 and
-                ' 11:05 both end in "115". Two runs by the same login in the same minute also
-                ' share one name.
-                Dim TABLA_TEMPORAL As String = String.Format("TEMP_{0}{1}{2}{3}", strTabOrigen, [GLOBAL].gUsuario.Login, Now.Hour, Now.Minute)
+                ' The name is TEMP_COMPROBANTESSP plus login and a new GUID, so no two runs share it.
+                Dim TABLA_TEMPORAL As String = String.Format("TEMP_{0}{1}{2}", strTabOrigen, [GLOBAL].gUsuario.Login, Guid.NewGuid().ToString("N"))
 
                 ' Test 1 calls the _TEST variant, which receives neither tipo_comp nor the project
                 ' connection string.
@@ -1232,9 +1238,9 @@ Public Class FenreVikConnectionListForm
     End Sub
 
     ''' <summary>
-    ''' Value handed to the RFC prompt and shown in the callback confirmation.
+    ''' RFC typed at the RFC prompt, or the one read, shown in the callback confirmation.
     ''' </summary>
-    Dim dresRFC As System.Windows.Forms.DialogResult
+    Dim dresRFC As String = String.Empty
     ''' <summary>
     ''' Set by the CONTINUEPROCESS step and read by ObtenRespuestaCallBack to decide whether to
     ''' query.
