@@ -36,7 +36,7 @@ Public Class FormsTests
 
     ''' <summary>Runs a step and answers what it opens: the date dialog takes today, the RFC prompt takes rfc, message boxes
     ''' and result windows close; returns the boxes' texts and "frm_Test_SP" for each result window, in order.</summary>
-    Private Shared Function Answer(run As Action, Optional rfc As String = "") As List(Of String)
+    Friend Shared Function Answer(run As Action, Optional rfc As String = "") As List(Of String)
         Dim seen As New List(Of String), results As New HashSet(Of Form)
         Dim tm As New Timer With {.Interval = 100}
         AddHandler tm.Tick, Sub()

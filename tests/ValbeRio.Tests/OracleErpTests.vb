@@ -15,21 +15,7 @@ Public Class OracleErpTests
 
     ''' <summary>Runs some of the project's code and returns the text of each message box it shows, closing them.</summary>
     Private Shared Function Messages(run As Action) As String
-        Dim seen As New List(Of String)
-        Dim tm As New Timer With {.Interval = 100}
-        AddHandler tm.Tick, Sub()
-                                For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(b) b.GetType().Name = "MessageBoxForm").ToList()
-                                    seen.Add(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box).ToString())
-                                    box.Close()
-                                Next
-                            End Sub
-        tm.Start()
-        Try
-            run()
-        Finally
-            tm.Stop()
-        End Try
-        Return String.Join("|", seen)
+        Return String.Join("|", FormsTests.Answer(run))
     End Function
 
     <Fact>
