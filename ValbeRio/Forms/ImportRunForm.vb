@@ -96,7 +96,7 @@ Namespace Forms
                 Finally
                     If tabla <> "" Then
                         Dim dal As New WeldaTor.DataLayer.CLS_gConf_Import_SPDAL With {.ConnectionString = connString}
-                        dal.DeteleTableTemp(tabla)
+                        dal.DeleteTableTemp(tabla)
                     End If
                 End Try
             Next

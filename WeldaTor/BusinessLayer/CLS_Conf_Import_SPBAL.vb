@@ -21,7 +21,7 @@ Namespace BusinessLayer
         End Function
 
         Public Function DeleteTableTemp(ByVal TablaActiva As String) As Integer
-            Return DAL.DeteleTableTemp(TablaActiva)
+            Return DAL.DeleteTableTemp(TablaActiva)
         End Function
 
         ''' <summary>Per day from FhaInicial to FhaFinal (yyyyMMdd): gMaestra count against the ERP's daily count.</summary>

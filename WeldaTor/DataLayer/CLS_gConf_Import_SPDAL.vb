@@ -915,7 +915,7 @@ Namespace DataLayer
                                     ' On failure the inserted UUIDs are rolled back and the working
                                     ' table is dropped.
                                     tx.Rollback()
-                                    DeteleTableTemp(TablaActiva, NewConnString)
+                                    DeleteTableTemp(TablaActiva, NewConnString)
                                     CnOracle.Close()
                                     cn.Close()
                                 End Try
@@ -953,7 +953,7 @@ Namespace DataLayer
                     ' rows, which returns Nothing.
                     CnOracle.Close()
                     If OptionPackage = 1 Then
-                        DeteleTableTemp(TablaActiva, NewConnString)
+                        DeleteTableTemp(TablaActiva, NewConnString)
                     End If
                     Return NewDtDIOT
                 Finally
@@ -961,7 +961,7 @@ Namespace DataLayer
                 End Try
             Catch ex As Exception
                 If OptionPackage = 1 Then
-                    DeteleTableTemp(TablaActiva, NewConnString)
+                    DeleteTableTemp(TablaActiva, NewConnString)
                 End If
                 Return NewDtDIOT
             Finally
@@ -974,7 +974,7 @@ Namespace DataLayer
         ''' given) when the table exists, and does nothing when it does not. Any error is swallowed
         ''' and 0 is returned.
         ''' </summary>
-        Public Function DeteleTableTemp(ByVal TablaActiva As String, Optional ByVal ConnString As String = Nothing) As Integer
+        Public Function DeleteTableTemp(ByVal TablaActiva As String, Optional ByVal ConnString As String = Nothing) As Integer
             Try
                 Dim strQuery As New StringBuilder
                 ' Here the bracketed name sits inside an N'...' literal, so its single quotes are
@@ -1007,7 +1007,7 @@ Namespace DataLayer
         ''' <summary>
         ''' This only reads the Oracle function and returns its first table as fetched, even when
         ''' that table is empty. On error it shows the message in a MessageBox, which needs an
-        ''' interactive session, calls DeteleTableTemp and returns an empty table.
+        ''' interactive session, calls DeleteTableTemp and returns an empty table.
         ''' Calls the Oracle function and returns its cursor rows without saving anything. On failure it
         ''' shows the message in a MessageBox, drops TablaActiva and returns an empty DataTable.
         ''' </summary>
@@ -1048,14 +1048,14 @@ Namespace DataLayer
                 Catch ex As Exception
                     CnOracle.Close()
                     MessageBox.Show(ex.Message.ToString())
-                    DeteleTableTemp(TablaActiva)
+                    DeleteTableTemp(TablaActiva)
                     Return NewDtDIOT
                 Finally
                     CnOracle.Close()
                 End Try
             Catch ex As Exception
                 MessageBox.Show(ex.Message.ToString())
-                DeteleTableTemp(TablaActiva)
+                DeleteTableTemp(TablaActiva)
                 Return NewDtDIOT
             End Try
         End Function

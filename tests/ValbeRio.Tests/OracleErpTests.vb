@@ -41,9 +41,9 @@ Public Class OracleErpTests
                                                              "PKG_GUARDATA", "FN_CANCELADOS", "COMPROBANTESSP", table, "Clientes", Guardata & "2").Columns.Count)
             Next
         Finally
-            dal.DeteleTableTemp(table)
+            dal.DeleteTableTemp(table)
             dal.ConnectionString = Guardata & "2"
-            dal.DeteleTableTemp(table)
+            dal.DeleteTableTemp(table)
         End Try
     End Sub
 

@@ -99,8 +99,8 @@ Public Class SqlServerTests
             ' This count keeps deleted invoices; a day without an ERP row joins to NULL and sorts first.
             Assert.Equal({Day(39) & ":0:False", Day(40) & ":2:True", Day(38) & ":2:False"}, Rows(d.GetgmCant(Day(40), Day(38), erp, "Clientes", d.ConnectionString), "CantidadGM", "ESTATUS"))
         Finally
-            d.DeteleTableTemp(erp)
-            d.DeteleTableTemp("TempDate")
+            d.DeleteTableTemp(erp)
+            d.DeleteTableTemp("TempDate")
             RemoveDays(d.ConnectionString)
         End Try
     End Sub
