@@ -222,7 +222,7 @@ Public Class ErpConnectionSettingsForm
             Else
                 ObjCLS_Conf.MultiEmpresa = False
             End If
-            ObjCLS_Conf.TipoAcccion = 0
+            ObjCLS_Conf.TipoAccion = 0
             ' For types other than CLIENTE the Cancelados names are written as empty strings, so
             ' earlier values are overwritten on every save.
             If Not String.IsNullOrWhiteSpace(TipoComprobanteComboBoxEdit.EditValue) Then

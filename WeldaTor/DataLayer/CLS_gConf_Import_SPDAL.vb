@@ -73,7 +73,7 @@ Namespace DataLayer
 
         ''' <summary>
         ''' A null column leaves the entity's default value in place. Column NombreProyecto maps to
-        ''' NomProyecto, and TipoAccion maps to TipoAcccion. Insert and Update write the same pairs
+        ''' NomProyecto. Insert and Update write the same pairs
         ''' back, so a new column has to be added in all three places.
         ''' Row must contain every column read below; a missing column makes Row.Item throw. DBNull
         ''' values leave the entity's default in place.
@@ -107,7 +107,7 @@ Namespace DataLayer
                         If Not IsDBNull(Row("NombreProyecto")) Then .NomProyecto = CStr(Row("NombreProyecto"))
                         If Not IsDBNull(Row("Id_Proyecto")) Then .Id_Proyecto = CInt(Row("Id_Proyecto"))
                         If Not IsDBNull(Row("LicenciaM")) Then .LicenciaM = CStr(Row("LicenciaM"))
-                        If Not IsDBNull(Row("TipoAccion")) Then .TipoAcccion = CInt(Row("TipoAccion"))
+                        If Not IsDBNull(Row("TipoAccion")) Then .TipoAccion = CInt(Row("TipoAccion"))
                         If Not IsDBNull(Row("TablaCancelaciones")) Then .TablaCancelaciones = CStr(Row("TablaCancelaciones"))
                         If Not IsDBNull(Row("PaqueteCSP")) Then .PaqueteCSP = CStr(Row("PaqueteCSP"))
                         If Not IsDBNull(Row("FuncionCSP")) Then .FuncionCSP = CStr(Row("FuncionCSP"))
@@ -263,7 +263,7 @@ Namespace DataLayer
                             strField_Values.Add(New CLS_FieldValues("NombreProyecto", .NomProyecto))
                             strField_Values.Add(New CLS_FieldValues("Id_Proyecto", .Id_Proyecto, eBook.DataLayer.ModEnums.FieldType.ftNumeric))
                             strField_Values.Add(New CLS_FieldValues("LicenciaM", .LicenciaM))
-                            strField_Values.Add(New CLS_FieldValues("TipoAccion", .TipoAcccion, eBook.DataLayer.ModEnums.FieldType.ftNumeric))
+                            strField_Values.Add(New CLS_FieldValues("TipoAccion", .TipoAccion, eBook.DataLayer.ModEnums.FieldType.ftNumeric))
                             strField_Values.Add(New CLS_FieldValues("TablaCancelaciones", .TablaCancelaciones))
                             strField_Values.Add(New CLS_FieldValues("PaqueteCSP", .PaqueteCSP))
                             strField_Values.Add(New CLS_FieldValues("FuncionCSP", .FuncionCSP))
@@ -317,7 +317,7 @@ Namespace DataLayer
                             strField_Values.Add(New CLS_FieldValues("NombreProyecto", .NomProyecto))
                             strField_Values.Add(New CLS_FieldValues("Id_Proyecto", .Id_Proyecto, eBook.DataLayer.ModEnums.FieldType.ftNumeric))
                             strField_Values.Add(New CLS_FieldValues("LicenciaM", .LicenciaM))
-                            strField_Values.Add(New CLS_FieldValues("TipoAccion", .TipoAcccion, eBook.DataLayer.ModEnums.FieldType.ftNumeric))
+                            strField_Values.Add(New CLS_FieldValues("TipoAccion", .TipoAccion, eBook.DataLayer.ModEnums.FieldType.ftNumeric))
                             strField_Values.Add(New CLS_FieldValues("TablaCancelaciones", .TablaCancelaciones))
                             strField_Values.Add(New CLS_FieldValues("PaqueteCSP", .PaqueteCSP))
                             strField_Values.Add(New CLS_FieldValues("FuncionCSP", .FuncionCSP))

@@ -27,10 +27,6 @@ Public Class CLS_Conf_Import_SPInfo
         Public Const NomProyecto As String = "NombreProyecto"
         Public Const Id_Proyecto As String = "Id_Proyecto"
         Public Const LicenciaM As String = "LicenciaM"
-        ''' <summary>
-        ''' This column feeds property TipoAcccion, so matching by property name alone will not find
-        ''' it.
-        ''' </summary>
         Public Const TipoAccion As String = "TipoAccion"
         Public Const TablaCancelaciones As String = "TablaCancelaciones"
         Public Const PaqueteCSP As String = "PaqueteCSP"
@@ -61,7 +57,7 @@ Public Class CLS_Conf_Import_SPInfo
     Public Property NomProyecto As String
     Public Property Id_Proyecto As Integer
     Public Property LicenciaM As String
-    Public Property TipoAcccion As Integer
+    Public Property TipoAccion As Integer
     Public Property TablaCancelaciones As String
     Public Property PaqueteCSP As String
     Public Property FuncionCSP As String
