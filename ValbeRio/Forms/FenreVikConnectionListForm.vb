@@ -558,7 +558,7 @@ Public Class FenreVikConnectionListForm
     ''' query. The button becomes reachable once Ctrl+Shift+L shows it. A non-CLIENTE row is refused
     ''' with a warning.
     ''' </summary>
-    Private Sub BarButtonItem1_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles EstatusBarButtonItem.ItemClick
+    Private Sub EstatusBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles EstatusBarButtonItem.ItemClick
         Dim List_dbConf As New List(Of CLS_Conf_Import_SPInfo)
         Dim ConfInfo As New CLS_Conf_Import_SPInfo
 
@@ -639,7 +639,7 @@ Public Class FenreVikConnectionListForm
     ''' Same as the status test but with package 0, so any origin is accepted; the result is shown
     ''' modally.
     ''' </summary>
-    Private Sub BarButtonItem2_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles ConteoBarButtonItem.ItemClick
+    Private Sub ConteoBarButtonItem_ItemClick(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles ConteoBarButtonItem.ItemClick
         Dim List_dbConf As New List(Of CLS_Conf_Import_SPInfo)
         Dim ConfInfo As New CLS_Conf_Import_SPInfo
 
@@ -921,7 +921,7 @@ Public Class FenreVikConnectionListForm
                     Dim infoCom As New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo
 
                     Dim nRFC As String = String.Empty
-                    dresRFC = String.Empty
+                    RFCCallBack = String.Empty
                     CallBack.FireEvent(New CLS_BackgroundResponseInfo With {
                                        .StepCustom = "SETPROGRAMMESSAGE",
                                        .StrValue = "Obteniendo RFC..."})
@@ -939,7 +939,7 @@ Public Class FenreVikConnectionListForm
                     End Try
                     ' The RFC typed at the prompt is used for the query, and the one read is shown in
                     ' the confirmation.
-                    If String.IsNullOrEmpty(nRFC) Then nRFC = dresRFC Else dresRFC = nRFC
+                    If String.IsNullOrEmpty(nRFC) Then nRFC = RFCCallBack Else RFCCallBack = nRFC
 
                     If List_dbConf.Count >= 1 And Not AceptaFiltros Then
                         ' Both dates travel as one comma-joined string and are split on the comma
@@ -982,9 +982,9 @@ Public Class FenreVikConnectionListForm
 
                 Case "PROMPTRFC"
 
-                    ' The RFC typed here goes to dresRFC, which ObtenRespuestaCallBack then queries
+                    ' The RFC typed here goes to RFCCallBack, which ObtenRespuestaCallBack then queries
                     ' with and the CONTINUEPROCESS confirmation shows.
-                    CLS_Prompt.Show("Parámetros", "RFC", dresRFC)
+                    CLS_Prompt.Show("Parámetros", "RFC", RFCCallBack)
 
                 Case "CONTINUEPROCESS"
                     Dim fhaIni As String = String.Empty
@@ -995,7 +995,7 @@ Public Class FenreVikConnectionListForm
 
                     If System.Windows.Forms.DialogResult.OK = MessageBox.Show(
                                             String.Format("¿Desea continuar y realizar la consulta con los parámetros{0} FechaInicial: {1} , FechaFinal: {2} y RFC: {3}?",
-                                            vbNewLine, fhaIni, fhaFin, dresRFC), "Pregunta", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) Then
+                                            vbNewLine, fhaIni, fhaFin, RFCCallBack), "Pregunta", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) Then
                         AceptaFiltros = True
                     Else
                         AceptaFiltros = False
@@ -1240,7 +1240,7 @@ Public Class FenreVikConnectionListForm
     ''' <summary>
     ''' RFC typed at the RFC prompt, or the one read, shown in the callback confirmation.
     ''' </summary>
-    Dim dresRFC As String = String.Empty
+    Dim RFCCallBack As String = String.Empty
     ''' <summary>
     ''' Set by the CONTINUEPROCESS step and read by ObtenRespuestaCallBack to decide whether to
     ''' query.
