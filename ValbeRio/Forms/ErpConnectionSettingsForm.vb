@@ -192,7 +192,7 @@ Public Class ErpConnectionSettingsForm
                 End If
             End If
             Dim ObjCLS_Conf As New WeldaTor.EntityObjects.CLS_Conf_Import_SPInfo
-            Dim oCLS_LetraBAL As New WeldaTor.BusinessLayer.CLS_Conf_Import_SPBAL
+            Dim oCLS_ConfBAL As New WeldaTor.BusinessLayer.CLS_Conf_Import_SPBAL
 
             ' Database, service name and user are stored in upper case. The connection test
             ' trims the values and uppercases service name and user the same way, so a tested
@@ -244,7 +244,7 @@ Public Class ErpConnectionSettingsForm
             End If
             ' The confirmation and close happen only after Save returns without an exception; an
             ' exception is shown and the form stays open.
-            oCLS_LetraBAL.Save(ObjCLS_Conf)
+            oCLS_ConfBAL.Save(ObjCLS_Conf)
 
             Dim oMsg As MessageBoxButtons
             oMsg = MessageBoxButtons.OK
