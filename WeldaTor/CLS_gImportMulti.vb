@@ -280,12 +280,12 @@ Public Class CLS_gImportMulti
                     strMessaje = "Importacion Finalizada correctamente"
                     HasError = False
                 Else
-                    strMessaje = "Problemas de Importacion" + Chr(13) + Chr(10)
+                    strMessaje = "Problemas de Importacion" + vbCrLf
                     If FinishImportProveedores = False Then
-                        strMessaje = strMessaje + "Proveedores: " + ErrorP + Chr(13) + Chr(10)
+                        strMessaje = strMessaje + "Proveedores: " + ErrorP + vbCrLf
                     End If
                     If FinishImportAcreedores = False Then
-                        strMessaje = strMessaje + "Acreedores: " + ErrorA + Chr(13) + Chr(10)
+                        strMessaje = strMessaje + "Acreedores: " + ErrorA + vbCrLf
                     End If
                     If FinishImportClientes = False Then
                         strMessaje = strMessaje + "Clientes: " + ErrorC

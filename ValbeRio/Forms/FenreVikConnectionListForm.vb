@@ -429,11 +429,10 @@ Public Class FenreVikConnectionListForm
                 'Valida la selección
                 If TempGridCheckMarksSelection.SelectedCount >= 1 Then
 
-                    ' The box has OK and Cancel buttons. Its result is stored as Integer, and 1 is
-                    ' DialogResult.OK.
+                    ' The box has OK and Cancel buttons.
                     Question = MessageBox.Show(String.Format("¿Desea iniciar el proceso con {0} ?", If(TempGridCheckMarksSelection.SelectedCount > 1, "las conexiones seleccionadas", "la conexión seleccionada")), "Pregunta", MessageBoxButtons.OKCancel, MessageBoxIcon.Question)
 
-                    If Question = 1 Then
+                    If Question = DialogResult.OK Then
 
                         For i = 0 To TempGridCheckMarksSelection.SelectedCount - 1
                             ConfInfo = New CLS_Conf_Import_SPInfo
