@@ -165,7 +165,7 @@ Public Class CLS_gImportMulti
                         connString = PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK
                     Else
                         Test.Utils.CLS_LOG_APP.WriteTxtFile("Intenta obtener la conexión de importación.")
-                        Dim p As New CHK_NET.EntityObjects.CLS_ProjectInfo
+                        Dim p As CHK_NET.EntityObjects.CLS_ProjectInfo
 
                         p = VerifyGetSelectProject(_dbConf.Id_Proyecto)
 
@@ -192,7 +192,7 @@ Public Class CLS_gImportMulti
 
                     Dim companiaBAL As New CLS_CompaniaBAL
                     companiaBAL.ConnectionString = connString
-                    Dim companiaInfo As New CLS_CompaniaInfo
+                    Dim companiaInfo As CLS_CompaniaInfo
                     companiaInfo = companiaBAL.GetCompaniaInfo
 
                     Test.Utils.CLS_LOG_APP.WriteTxtFile($"Se obtiene info de la empresa: {companiaInfo.Rfc}")
@@ -216,7 +216,7 @@ Public Class CLS_gImportMulti
                         ' An empty or Nothing result means the import succeeded. Any other text is
                         ' an error, added to those of earlier connections of this origin, so a later
                         ' success does not hide it; they are shown for this origin.
-                        ErrorP += Bal_g.ImportarFenreVikGuardata(CInt(FHAINI), CInt(FHAFIN), _dbConf.Servidor, _dbConf.Protocolo, _dbConf.Puerto, _dbConf.Service_Name, _dbConf.DataBase, _dbConf.USR, _dbConf.Password, _dbConf.Origen, _dbConf.Paquete, _dbConf.Funcion, _dbConf.Procedimiento, m_MultiEmpresa, _dbConf.LicenciaM, _dbConf.Id_Proyecto, connString, sTempTable, companiaInfo.Rfc)
+                        ErrorP += Bal_g.ImportarFenreVikGuardata(FHAINI, FHAFIN, _dbConf.Servidor, _dbConf.Protocolo, _dbConf.Puerto, _dbConf.Service_Name, _dbConf.DataBase, _dbConf.USR, _dbConf.Password, _dbConf.Origen, _dbConf.Paquete, _dbConf.Funcion, _dbConf.Procedimiento, m_MultiEmpresa, _dbConf.LicenciaM, _dbConf.Id_Proyecto, connString, sTempTable, companiaInfo.Rfc)
 
                         Test.Utils.CLS_LOG_APP.WriteTxtFile($"Respuesta: {ErrorP}")
 
@@ -234,7 +234,7 @@ Public Class CLS_gImportMulti
                         sbSharpDrop.AppendLine($"IF OBJECT_ID (N'dbo.{EscapeSqlLiteral(QuoteSqlName(sTempTable))}', N'U') IS NOT NULL  BEGIN")
                         sbSharpDrop.AppendLine($"DROP TABLE {QuoteSqlName(sTempTable)}")
                         sbSharpDrop.AppendLine("END")
-                        ErrorA += Bal_g.ImportarFenreVikGuardata(CInt(FHAINI), CInt(FHAFIN), _dbConf.Servidor, _dbConf.Protocolo, _dbConf.Puerto, _dbConf.Service_Name, _dbConf.DataBase, _dbConf.USR, _dbConf.Password, _dbConf.Origen, _dbConf.Paquete, _dbConf.Funcion, _dbConf.Procedimiento, m_MultiEmpresa, _dbConf.LicenciaM, _dbConf.Id_Proyecto, connString, sTempTable, companiaInfo.Rfc)
+                        ErrorA += Bal_g.ImportarFenreVikGuardata(FHAINI, FHAFIN, _dbConf.Servidor, _dbConf.Protocolo, _dbConf.Puerto, _dbConf.Service_Name, _dbConf.DataBase, _dbConf.USR, _dbConf.Password, _dbConf.Origen, _dbConf.Paquete, _dbConf.Funcion, _dbConf.Procedimiento, m_MultiEmpresa, _dbConf.LicenciaM, _dbConf.Id_Proyecto, connString, sTempTable, companiaInfo.Rfc)
                         Test.Utils.CLS_LOG_APP.WriteTxtFile($"Respuesta: {ErrorA}")
                         If String.IsNullOrEmpty(ErrorA) Then
                             FinishImportAcreedores = True
@@ -250,7 +250,7 @@ Public Class CLS_gImportMulti
                         sbSharpDrop.AppendLine($"IF OBJECT_ID (N'dbo.{EscapeSqlLiteral(QuoteSqlName(sTempTable))}', N'U') IS NOT NULL  BEGIN")
                         sbSharpDrop.AppendLine($"DROP TABLE {QuoteSqlName(sTempTable)}")
                         sbSharpDrop.AppendLine("END")
-                        ErrorC += Bal_g.ImportarFenreVikGuardata(CInt(FHAINI), CInt(FHAFIN), _dbConf.Servidor, _dbConf.Protocolo, _dbConf.Puerto, _dbConf.Service_Name, _dbConf.DataBase, _dbConf.USR, _dbConf.Password, _dbConf.Origen, _dbConf.Paquete, _dbConf.Funcion, _dbConf.Procedimiento, m_MultiEmpresa, _dbConf.LicenciaM, _dbConf.Id_Proyecto, connString, sTempTable, companiaInfo.Rfc)
+                        ErrorC += Bal_g.ImportarFenreVikGuardata(FHAINI, FHAFIN, _dbConf.Servidor, _dbConf.Protocolo, _dbConf.Puerto, _dbConf.Service_Name, _dbConf.DataBase, _dbConf.USR, _dbConf.Password, _dbConf.Origen, _dbConf.Paquete, _dbConf.Funcion, _dbConf.Procedimiento, m_MultiEmpresa, _dbConf.LicenciaM, _dbConf.Id_Proyecto, connString, sTempTable, companiaInfo.Rfc)
                         Test.Utils.CLS_LOG_APP.WriteTxtFile($"Respuesta: {ErrorC}")
                         If String.IsNullOrEmpty(ErrorC) Then
                             FinishImportClientes = True

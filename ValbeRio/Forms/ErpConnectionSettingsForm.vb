@@ -246,9 +246,7 @@ Public Class ErpConnectionSettingsForm
             ' exception is shown and the form stays open.
             oCLS_ConfBAL.Save(ObjCLS_Conf)
 
-            Dim oMsg As MessageBoxButtons
-            oMsg = MessageBoxButtons.OK
-            MessageBox.Show("Datos Guardados", "Guardar", oMsg)
+            MessageBox.Show("Datos Guardados", "Guardar", MessageBoxButtons.OK)
             Me.Close()
 
         Catch ex As Exception

@@ -89,7 +89,7 @@ Public Class FenreVikConnectionListForm
             AgregarBarButtonItem.Enabled = False
         End If
         Dim BALogin As New CLS_CompaniaBAL
-        Dim InfoEmpresa As New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo
+        Dim InfoEmpresa As LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo
         InfoEmpresa = BALogin.GetCompaniaInfo
         ' A missing company setup closes the form. Close only requests closing, so the rest of
         ' Load still runs.
@@ -802,7 +802,7 @@ Public Class FenreVikConnectionListForm
                     SetProgramMessage("Conectando con el proyecto...")
                     Splash.Show("Procesando", "Obteniendo conexión al proyecto...")
                     System.Windows.Forms.Application.DoEvents()
-                    Dim project As CLS_ProjectInfo = New CLS_ProjectInfo
+                    Dim project As CLS_ProjectInfo
                     ' Besides returning the project, this rewrites the GLOBAL.CONFIG connection
                     ' settings for the whole process. Id_Proyecto 0, which single-company rows
                     ' carry, returns Nothing, and the next line then throws into the outer Catch.
@@ -827,7 +827,7 @@ Public Class FenreVikConnectionListForm
                     ' this string, not from the default connection used in Load.
                     balCom.ConnectionString = conexionImportacion
 
-                    Dim infoCom As New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo
+                    Dim infoCom As LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo
                     SetProgramMessage("")
                     Dim nRFC As String = String.Empty
                     SetProgramMessage("Obteniendo RFC...")
@@ -901,7 +901,7 @@ Public Class FenreVikConnectionListForm
                                   .StepCustom = "SETPROGRAMMESSAGE",
                                   .StrValue = "Conectando con el proyecto..."})
 
-                    Dim project As CLS_ProjectInfo = New CLS_ProjectInfo
+                    Dim project As CLS_ProjectInfo
                     project = VerifyGetSelectProject(itmConex.Id_Proyecto)
 
                     'PASO 1: Se obtiene la cadena de conexión que iniciará y terminará el proceso multiempresa
@@ -917,7 +917,7 @@ Public Class FenreVikConnectionListForm
                     Dim balCom As CLS_CompaniaBAL = New CLS_CompaniaBAL
                     balCom.ConnectionString = conexionImportacion
 
-                    Dim infoCom As New LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo
+                    Dim infoCom As LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects.DefaultBooks.CLS_CompaniaInfo
 
                     Dim nRFC As String = String.Empty
                     RFCCallBack = String.Empty
@@ -988,7 +988,7 @@ Public Class FenreVikConnectionListForm
                 Case "CONTINUEPROCESS"
                     Dim fhaIni As String = String.Empty
                     Dim fhaFin As String = String.Empty
-                    Dim dtArr() As String = e.Response.StrValue.Split(CChar(","))
+                    Dim dtArr() As String = e.Response.StrValue.Split(","c)
                     fhaIni = dtArr(0)
                     fhaFin = dtArr(1)
 

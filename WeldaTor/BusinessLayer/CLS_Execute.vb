@@ -87,14 +87,12 @@ Public Class CLS_Execute
                     ' Start and end are the same day, so the import covers exactly one day, five
                     ' days before today.
                     Dim Fha As Date = Today.AddDays(-5)
-                    Dim Fha_ As Date = Today.AddDays(-5)
                     ' Builds yyyyMMdd. "0#" pads the month and day to two digits, so month 3 and
                     ' day 7 give "03" and "07".
                     Dim strFecha As String = $"{Fha.Year}{Fha.Month.ToString("0#")}{Fha.Day.ToString("0#")}"
-                    Dim strFecha_ As String = $"{Fha_.Year}{Fha_.Month.ToString("0#")}{Fha_.Day.ToString("0#")}"
                     Dim gl As New CLS_gImportMulti With {
                         .FHAINI = strFecha,
-                        .FHAFIN = strFecha_,
+                        .FHAFIN = strFecha,
                         .MultiEmpresa = 1
                     }
                     gl.Start()

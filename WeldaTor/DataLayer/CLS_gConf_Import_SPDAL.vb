@@ -767,7 +767,7 @@ Namespace DataLayer
                 TableQuery = String.Format("CREATE TABLE [dbo].{0} ([FACT_UUID] [nvarchar](100) Not NULL PRIMARY KEY ([FACT_UUID]))", QuoteIdentifier(TablaActiva))
             End If
             If String.IsNullOrEmpty(TableQuery) = False Then
-                SqlHelper.ExecuteNonQuery(TableQuery.ToString(), NewConnString)
+                SqlHelper.ExecuteNonQuery(TableQuery, NewConnString)
             End If
 
 
@@ -1047,14 +1047,14 @@ Namespace DataLayer
                     End If
                 Catch ex As Exception
                     CnOracle.Close()
-                    MessageBox.Show(ex.Message.ToString())
+                    MessageBox.Show(ex.Message)
                     DeleteTableTemp(TablaActiva)
                     Return NewDtDIOT
                 Finally
                     CnOracle.Close()
                 End Try
             Catch ex As Exception
-                MessageBox.Show(ex.Message.ToString())
+                MessageBox.Show(ex.Message)
                 DeleteTableTemp(TablaActiva)
                 Return NewDtDIOT
             End Try

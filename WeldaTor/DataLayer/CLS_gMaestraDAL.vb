@@ -55,7 +55,7 @@ Public Class CLS_gMaestraDAL : Inherits LORVAVEX.MINETRA.Satelites.Guardata.Core
             ' clean. The key (documento, empresa) also becomes the key of the in-memory table
             ' below.
             Dim sbBegin As String = String.Format("CREATE TABLE [dbo].{0} ([documento] [nvarchar](100) not NULL,[serie] [nvarchar](500) NULL,[folio] [nvarchar](100) NULL,[ORIGEN] [nvarchar](100) NULL,[tipoComprobante] [nvarchar](100) NULL,[fechaEmision] [varchar](50) NULL,[fechaTimbrado] [varchar](50) NULL,[rfcEmisor] [nvarchar](50) NULL,[razonsocialEmisor] [nvarchar](3000) NULL,[rfcReceptor] [nvarchar](50) NULL,[razonsocialReceptor] [nvarchar](3000) NULL,[total] [varchar](80) NULL,[empresa] [varchar](50) NOT NULL, Accion [nvarchar](50) , FHA_CAMBIO [DATETIME],Encontrados int PRIMARY KEY ([documento],[empresa]))", TablaActivaSql)
-            SqlHelper.ExecuteNonQuery(sbBegin.ToString(), Me.ConnectionString)
+            SqlHelper.ExecuteNonQuery(sbBegin, Me.ConnectionString)
 
             'establecemos conexion con nuestra base de datos de cliente
             cnLorvavex = New SqlConnection(Me.ConnectionString)
@@ -106,7 +106,6 @@ Public Class CLS_gMaestraDAL : Inherits LORVAVEX.MINETRA.Satelites.Guardata.Core
                 'Parámetro  que retornará la función
                 ora.Parameters.Add("v_Return ", OracleDbType.RefCursor).Direction = ParameterDirection.ReturnValue
                 Dim DaOracle As New OracleDataAdapter(ora)
-                Dim Sdb As String = String.Empty
 
                 DaOracle.Fill(DSORACLE, TablaActiva)
                 ' Total counts every row the Oracle function returned, before the RFC filter.
@@ -383,7 +382,7 @@ Public Class CLS_gMaestraDAL : Inherits LORVAVEX.MINETRA.Satelites.Guardata.Core
 
             '##################################################################################
             Dim M_book As New CLS_Book With {.ConnectionString = ConexionActual}
-            Dim BookInfo As New CLS_BookInfo
+            Dim BookInfo As CLS_BookInfo
 
             BookInfo = M_book.GetBook("gMaestra")
             Dim BookgMaestra As Integer = BookInfo.Id
@@ -393,7 +392,6 @@ Public Class CLS_gMaestraDAL : Inherits LORVAVEX.MINETRA.Satelites.Guardata.Core
 
             BookInfo = M_book.GetBook("gMaestraModificado")
             Dim BookGMaestraModificados As Integer = BookInfo.Id
-            Dim HTparamsResta As Hashtable
 
             Dim query As String
             query = My.Resources.scr_ImportacionFenreVik
@@ -406,9 +404,8 @@ Public Class CLS_gMaestraDAL : Inherits LORVAVEX.MINETRA.Satelites.Guardata.Core
             query = query.Replace("<TABLATEMPORAL>", TablaTemp)
 
             Dim _params As New Hashtable From {{"@RFC", RFC_Empresa}, {"@BOOKIDGMAESTRA", BookgMaestra}, {"@BOOKIDOBSERVACIONES", BookgMaestraObservaciones}, {"@BOOKIDMODIFICADOS", BookGMaestraModificados}, {"@FHINICIO", FHInicio}, {"@FHFIN", FHFin}, {"@ORIGEN", Origen}}
-            HTparamsResta = _params
 
-            Return SqlHelper.ExecuteDatatable(query, HTparamsResta, Me.ConnectionString, 0)
+            Return SqlHelper.ExecuteDatatable(query, _params, Me.ConnectionString, 0)
 
         Catch ex As Exception
             ' Only the message is kept, prefixed with this method's name, and the original
