@@ -62,6 +62,16 @@ Public Class ValbeRioFormsTests
             Assert.Equal("", frm.AgregaUsuario(nuevo, "Usuario Nuevo", "clave", 3))
             Assert.NotEqual("", frm.AgregaUsuario(nuevo, "Otro", "otra", 5))
             Assert.NotEqual("", frm.AgregaUsuario(" ", "Otro", "otra", 5))
+            ' Agregar stores the post typed into the field, for each user added in the window.
+            frm.Show()
+            Dim campo = Function(name As String) frm.Controls.Find(name, True).Single()
+            For Each puesto In {2, 4}
+                Dim login = "PU" & Guid.NewGuid().ToString("N").Substring(0, 8)
+                campo("LoginTextEdit").Text = login
+                campo("PuestoNumericUpDown").Controls.OfType(Of System.Windows.Forms.TextBox)().Single().Text = CStr(puesto)
+                Assert.Equal({"Usuario agregado."}, FormsTests.Answer(Sub() CType(campo("AgregarSimpleButton"), System.Windows.Forms.Button).PerformClick()))
+                Assert.Equal(puesto, CLS_USUARIO.GetUsuaurioByLogin_(login).Puesto)
+            Next
         End Using
         Dim added = CLS_USUARIO.GetUsuaurioByLogin_(nuevo)
         Assert.Equal({4, 3}, {added.GroupId, added.Puesto})

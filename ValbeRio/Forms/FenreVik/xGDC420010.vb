@@ -46,6 +46,9 @@ Namespace Forms.FenreVik
         End Sub
 
         Private Sub AgregarSimpleButton_Click(sender As Object, e As EventArgs) Handles AgregarSimpleButton.Click
+            ' The post shown in the field, kept within the field's range; Mono's Value may miss a post typed after an earlier read.
+            Dim puesto As Decimal
+            If Decimal.TryParse(PuestoNumericUpDown.Text, puesto) Then PuestoNumericUpDown.Value = Math.Min(Math.Max(puesto, PuestoNumericUpDown.Minimum), PuestoNumericUpDown.Maximum)
             Dim msg As String = AgregaUsuario(LoginTextEdit.Text, NombreTextEdit.Text, PasswordTextEdit.Text, CInt(PuestoNumericUpDown.Value))
             If msg <> "" Then
                 MessageBox.Show(msg, "Usuarios", MessageBoxButtons.OK, MessageBoxIcon.Warning)
